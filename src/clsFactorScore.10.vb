@@ -65,7 +65,7 @@ Partial Public Class clsFactorScore
                     ' Only the exact string "男" selects the male tables. Any other value,
                     ' including an empty one, falls to the female tables.
                     If m_ClientInfo.strSex = "男" Then '计算男性团体T分
-                        Select Case CStr(m_ClientInfo.strSex)
+                        Select Case m_ClientInfo.sngAge
                             Case Is < CStr(6)
                                 ' In every table, row 0 is subtracted from a factor's per-item
                                 ' score and row 1 divides the difference (see the T formula
@@ -151,7 +151,7 @@ Partial Public Class clsFactorScore
                         End Select
                     Else
                         '计算女性团体T分
-                        Select Case CStr(m_ClientInfo.strSex)
+                        Select Case m_ClientInfo.sngAge
                             Case Is < CStr(6)
                                 ReDim aryStatDF(1, 5)
                                 aryStatDF(0, 0) = 0.49

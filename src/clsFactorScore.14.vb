@@ -181,7 +181,7 @@ Partial Public Class clsFactorScore
     Public Function GetHsqFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA(,) As Single, ByRef vAppraise As String) As Boolean
         Dim bGetHsqFactorScoreResult As Boolean = False
         Dim arrNoAnswer(7) As Integer '各因子没有回答个数数组
-        Dim arrWillDo(7) As Integer '各因子可替代的分数数组
+        Dim arrWillDo(7) As Single '各因子可替代的分数数组
         Try
             ReDim vFactorA(7, 1)
             For i As Integer = vFactorA.GetLowerBound(0) To vFactorA.GetUpperBound(0)

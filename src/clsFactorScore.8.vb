@@ -14,7 +14,7 @@ Partial Public Class clsFactorScore
 	ByRef vAppraiseA() As String) As Boolean
 		Dim IsOk As Boolean = False
 		' Cumulative question bounds: rows 0 to 5 hold questions 1-7, 8-10, 11-14, 15-22, 23-27
-		' and 28-33. Questions past 33 go to row 6.
+		' and 28-33. Questions past 33 are in no group, and row 6 sums rows 0 to 5.
 		Dim tAskNumberA() As Integer = {0, 7, 10, 14, 22, 27, 33, 36}
 		Dim tAnswer() As String
 		Dim tSplitInfo() As String
@@ -54,8 +54,10 @@ Partial Public Class clsFactorScore
 							vFactorA(tK, 3) = Math.Round(vFactorA(tK, 2) / (tAskNumberA(tK + 1) - tAskNumberA(tK)), 2)
 							tK = tK + 1
 						End If
-						vFactorA(tK, 0) = vFactorA(tK, 0) + (CInt(tSplitInfo(tJ)) - 1)
-						vFactorA(tK, 2) = vFactorA(tK, 2) + (CInt(tSplitInfo(tJ + 1)) - 1)
+						If tK < 6 Then
+							vFactorA(tK, 0) = vFactorA(tK, 0) + (CInt(tSplitInfo(tJ)) - 1)
+							vFactorA(tK, 2) = vFactorA(tK, 2) + (CInt(tSplitInfo(tJ + 1)) - 1)
+						End If
 					Next
 					'//总量表值
 					For tJ = 0 To 5

@@ -169,6 +169,7 @@ Partial Public Class clsFactorScore
       Dim txt() As String
       Dim iTmp() As String
       Dim j As Integer
+      Dim sngTotal As Single = 0
       ' Row i gives the points for the answer codes of question group i. Groups 0 to 3 score only
       ' for code 1. The last group scores 3.5 down to 0 for codes 1 to 5. A code above 5 throws,
       ' so the method returns False.
@@ -185,11 +186,11 @@ Partial Public Class clsFactorScore
                For i = factorBase.GetLowerBound(0) To factorBase.GetUpperBound(0)
                   iTmp = Split(factorBase(i), ",")
                   For j = iTmp.GetLowerBound(0) To iTmp.GetUpperBound(0)
-                     ' CInt rounds half values to even after every item. 0 + 2.5 gives 2, while 3
-                     ' + 2.5 gives 6, so the total depends on the order of the items.
-                     vFactor = CInt(vFactor + factorValue(i, CInt(txt(CInt(iTmp(j)) - 1)) - 1))
+                     sngTotal = sngTotal + factorValue(i, CInt(txt(CInt(iTmp(j)) - 1)) - 1)
                   Next
                Next
+               ' The half points are added up first and rounded once, half to even.
+               vFactor = CInt(sngTotal)
                Select Case m_ClientInfo.strEducation
                   Case "文盲"
                      vAppraise = IIf(vFactor < 16, "痴呆", "正常")
