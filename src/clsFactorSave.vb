@@ -363,7 +363,7 @@ Public Class clsFactorSave
                 Case 52 To 55
                     '儿童行为量表
                     R_Out = objFactorScore.GetCbclFactorScore(vInfo, vAnswer, tFacA2, tContentsA2)
-                    ' Codes 52 to 55 share subCmi...
+                    ' Codes 52 to 55 share subCbcl.
                     tVar = tVar & " [subCbcl] (Total_o,Hdnl_o,Sjnl_o,Xxnl_o,Factor1_o,Factor1_d,Factor2_o,Factor2_d,Factor3_o,Factor3_d," _
                                         & "Factor4_o,Factor4_d,Factor5_o,Factor5_d,Factor6_o,Factor6_d,Factor7_o,Factor7_d,Factor8_o,Factor8_d,Factor9_o,Factor9_d) " _
                             & " VALUES (" & tFacA2(0).ToString & "," & tFacA2(1).ToString & "," & tFacA2(2).ToString & "," & tFacA2(3).ToString _

@@ -71,8 +71,8 @@ Partial Public Class clsFactorScore
                     tAppraise2 = New String() {"无", "轻", "中", "重", "不肯定"}
                     ' Codes must be 1 to 5, or the lookup throws and the method returns False.
                     ' tAnswer(1) and tAnswer(2) must follow "@@" in vAnswer.
-                    vAppraiseA(0) = tAnswer(1) + Space(4) + tAppraise1(CInt(tSplitInfo(64)) - 1)
-                    vAppraiseA(1) = tAnswer(2) + Space(4) + tAppraise1(CInt(tSplitInfo(66)) - 1)
+                    vAppraiseA(0) = tAnswer(1) + Space(4) + tAppraise1(CInt(tSplitInfo(66)) - 1)
+                    vAppraiseA(1) = tAnswer(2) + Space(4) + tAppraise1(CInt(tSplitInfo(68)) - 1)
                     vAppraiseA(2) = tAppraise2(CInt(tSplitInfo(70)) - 1)
                     vAppraiseA(3) = tAppraise2(CInt(tSplitInfo(71)) - 1)
 					'//后处理
