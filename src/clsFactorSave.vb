@@ -625,15 +625,15 @@ Public Class clsFactorSave
             End Select
             ' Every branch ends each element with a comma, and this line strips the last one. If
             ' nothing was appended, Substring(0, -1) throws. That happens when vLower > vUpper or
-            ' when vType falls into Case Else. The Catch then shows a second message and returns
-            ' "".
+            ' when vType falls into Case Else. The Catch then shows a second message and passes
+            ' the exception on.
             mvResult = mvResult.Substring(0, mvResult.Length - 1)
             Return mvResult
         Catch err As Exception
             MsgBox(err.Source & " " & err.Message, MsgBoxStyle.Exclamation, "内部错误 clsFactorSave")
-            ' When an exception occurs partway through a loop, the text built so far is returned,
-            ' and it still ends with a comma.
-            Return mvResult
+            ' An exception partway through a loop is passed on, so GetTableContentSQLvalue returns
+            ' "" and no partial value list reaches its statement.
+            Throw
         End Try
     End Function
 

@@ -68,9 +68,10 @@ Partial Public Class clsFactorScore
                     End If
                     vFactorA(2, 1) = vFactorA(2, 0)
 
-                    ' Ratio of the third time to 24 minus the first time plus the second. Example:
-                    ' 23:00, 7:00 and 6:30 give 6.5 / 8 = 0.81, which meets 0.75 and scores 1.
-                    Dim id34 As Single = Math.Round(tmpTimes(2) / (24 - tmpTimes(0) + tmpTimes(1)), 2)
+                    ' Ratio of the third time to the hours from the first time to the second, over
+                    ' midnight when the first is not earlier. Example: 23:00, 7:00 and 6:30 give
+                    ' 6.5 / 8 = 0.81, which meets 0.75 and scores 1; 0:30 and 7:00 span 6.5 hours.
+                    Dim id34 As Single = Math.Round(tmpTimes(2) / (IIf(tmpTimes(0) >= tmpTimes(1), 24, 0) - tmpTimes(0) + tmpTimes(1)), 2)
                     Dim prtDesc2ValueA() As Single = {0.85, 0.75, 0.65}
                     vFactorA(3, 0) = 3
                     ' Bounds are tried from the highest down, so the first one met gives the

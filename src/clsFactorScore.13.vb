@@ -249,7 +249,7 @@ Partial Public Class clsFactorScore
 					Dim OlsonRateTable(,) As Integer
 					' Any value other than "男" selects the second norm table.
 					If m_ClientInfo.strSex = "男" Then '男1
-						Dim CMTable1(,) As Integer = New Integer(,) {{6, 8}, {37, 6}, {35, 6}, {35, 6}, {34, 6}, {37, 6}, {34, 4}, {37, 7}, {38, 6}, {38, 6}, {29, 5}, {39, 7}}
+						Dim CMTable1(,) As Integer = New Integer(,) {{46, 8}, {37, 6}, {35, 6}, {35, 6}, {34, 6}, {37, 6}, {34, 4}, {37, 7}, {38, 6}, {38, 6}, {29, 5}, {39, 7}}
 						OlsonRateTable = CMTable1
 					Else '女2
 						Dim CMTable1(,) As Integer = New Integer(,) {{46, 8}, {37, 7}, {34, 6}, {34, 7}, {34, 6}, {38, 7}, {35, 4}, {38, 7}, {38, 6}, {39, 6}, {28, 6}, {40, 6}}

@@ -543,7 +543,7 @@ Partial Public Class clsFactorScore
       strArrayA(0, 24) = "48,49,74,75"
       strArrayA(0, 25) = "50,51,35,76"
       strArrayA(0, 26) = "36,77,78"
-      strArrayA(0, 27) = "52,77"
+      strArrayA(0, 27) = "52,79"
       strArrayA(0, 28) = "97,98,99,100"
       strArrayA(0, 29) = "81,53,54,55"
 

@@ -139,7 +139,7 @@ Partial Public Class clsFactorScore
         Dim i As Integer
         Dim arrAns() As String
 
-        tmpAnswer = "c,e,a,c,c,e,d,e,b,a,g,c,d,c,d,c,c,c,c,d,e,d,b,c,e,a,d,c,d,c,b,d,d,d,c,c,e,月,b,c,d,c,d,a,d,b,d,b,e,b,a,d,d,b,c,b,c,a,e,c"
+        tmpAnswer = "c,e,a,c,c,e,d,e,b,a,g,c,d,c,d,c,c,c,c,d,e,d,b,c,e,a,d,c,d,c,b,d,d,d,c,c,e,e,b,c,d,c,d,a,d,b,d,b,e,b,a,d,d,b,c,b,c,a,e,c"
         tmpArray = Split(tmpAnswer, ",")
 
         blnOk = False

@@ -190,7 +190,7 @@ Partial Public Class clsFactorScore
                     vFactorA(20, 0) = Math.Round(vFactorA(2, 1) + vFactorA(4, 1) + 11 - vFactorA(11, 1) + 11 - vFactorA(15, 1), 2)
 
                     vFactorA(21, 0) = Math.Round((vFactorA(14, 1) + vFactorA(5, 1) + vFactorA(2, 1)) * 2 + vFactorA(3, 1) + vFactorA(10, 1) + vFactorA(12, 1) + vFactorA(13, 1), 2)
-                    vFactorA(22, 0) = Math.Round((11 - vFactorA(0, 1) + vFactorA(1, 1) + 11 - vFactorA(4, 1) + vFactorA(7, 1)) * 2 + vFactorA(3, 1) + vFactorA(6, 1) + vFactorA(9, 1) + 11 - vFactorA(10, 1) + vFactorA(12, 1) + vFactorA(13, 1) + vFactorA(14, 1), 2)
+                    vFactorA(22, 0) = Math.Round((11 - vFactorA(0, 1) + vFactorA(1, 1) + 11 - vFactorA(4, 1) + vFactorA(7, 1)) * 2 + vFactorA(3, 1) + vFactorA(6, 1) + vFactorA(9, 1) + 11 - vFactorA(10, 1) + vFactorA(12, 1) + 2 * vFactorA(13, 1), 2)
                     vFactorA(23, 0) = Math.Round(vFactorA(1, 1) + vFactorA(5, 1) + vFactorA(14, 1) + 11 - vFactorA(4, 1), 2)
 
                     'add 4.1.n Doctor idea

@@ -461,9 +461,9 @@ Partial Public Class clsFactorScore
 					For j = LevelCutA.GetLowerBound(0) To LevelCutA.GetUpperBound(0)
 						If (vFactor >= LevelCutA(j)) Then
 							vAppraise = AppraiseA(j)
-							' The advice code counts down. Band 0 gives "21.1.2", band 1 gives
-							' "21.1.1", and the default is "21.1.3".
-							vDoctorIdea = "21.1." & (2 - j).ToString
+							' The advice code is the band plus one. Band 0 gives "21.1.1", band 1
+							' gives "21.1.2", and the default is "21.1.3".
+							vDoctorIdea = "21.1." & (j + 1).ToString
 							Exit For
 						End If
 					Next 

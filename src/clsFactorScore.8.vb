@@ -401,8 +401,8 @@ Partial Public Class clsFactorScore
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
 				tAnswer = Split(vAnswer, "|")
-				' Only items 1 to 23 are scored; items 24 and 25 only count toward the length
-				' check.
+				' Only items 2 to 23 are scored; item 1, the unscored opening question, and
+				' items 24 and 25 only count toward the length check.
 				If tAnswer.Length = 25 Then
 					'//计算
 					For tIndex = tQuestionNumberA.GetLowerBound(0) To tQuestionNumberA.GetUpperBound(0)

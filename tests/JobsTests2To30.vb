@@ -27,6 +27,7 @@ Public Class Jobs2To30Tests
     <InlineData(2, "1|2|3|4|5|6|7|8|9", 4, "", " INSERT INTO  [subRwgj] (CorrectAmount_o) VALUES (3)")>
     <InlineData(3, "c", 60, "", " INSERT INTO  [subGroup] (CorrectAmount_o,IQ_o) VALUES (19,'84')")>
     <InlineData(4, "2", 187, "", " INSERT INTO  [sub16Pf] (Lqx_o,Lqx_s,Lqx_d,Chx_o,Chx_s,Chx_d,Wdx_o,Wdx_s,Wdx_d,Cqx_o,Cqx_s,Cqx_d,Xfx_o,Xfx_s,Xfx_d,Yhx_o,Yhx_s,Yhx_d,Gwx_o,Gwx_s,Gwx_d,Mgx_o,Mgx_s,Mgx_d,Hyx_o,Hyx_s,Hyx_d,Hxx_o,Hxx_s,Hxx_d,Sgx_o,Sgx_s,Sgx_d,Ylx_o,Ylx_s,Ylx_d,Syx_o,Syx_s,Syx_d,Dlx_o,Dlx_s,Dlx_d,Zlx_o,Zlx_s,Zlx_d,Jzx_o,Jzx_s,Jzx_d,Syyjl_o,Nxywx_o,Gqax_o,Qnygd_o,Xljk_o,Zyycj_o,Czlgx_o,Zxhj_o) VALUES (10,6,'4.1.3',7,4,'4.2.2',13,5,'4.3.3',13,6,'4.4.3',13,6,'4.5.3',10,4,'4.6.4',13,7,'4.7.2',10,5,'4.8.3',10,4,'4.9.4',13,6,'4.10.3',10,6,'4.11.3',13,7,'4.12.2',10,4,'4.13.2',10,4,'4.14.4',10,4,'4.15.4',13,6,'4.16.3',5.9,7,5.7,4.8,20,46,74,17)")>
+    <InlineData(4, "1|2|3", 62, "|1", " INSERT INTO  [sub16Pf] (Lqx_o,Lqx_s,Lqx_d,Chx_o,Chx_s,Chx_d,Wdx_o,Wdx_s,Wdx_d,Cqx_o,Cqx_s,Cqx_d,Xfx_o,Xfx_s,Xfx_d,Yhx_o,Yhx_s,Yhx_d,Gwx_o,Gwx_s,Gwx_d,Mgx_o,Mgx_s,Mgx_d,Hyx_o,Hyx_s,Hyx_d,Hxx_o,Hxx_s,Hxx_d,Sgx_o,Sgx_s,Sgx_d,Ylx_o,Ylx_s,Ylx_d,Syx_o,Syx_s,Syx_d,Dlx_o,Dlx_s,Dlx_d,Zlx_o,Zlx_s,Zlx_d,Jzx_o,Jzx_s,Jzx_d,Syyjl_o,Nxywx_o,Gqax_o,Qnygd_o,Xljk_o,Zyycj_o,Czlgx_o,Zxhj_o) VALUES (9,6,'4.1.3',6,3,'4.2.3',11,3,'4.3.5',14,7,'4.4.2',11,5,'4.5.3',15,7,'4.6.2',12,6,'4.7.3',15,9,'4.8.1',10,4,'4.9.4',18,9,'4.10.1',8,5,'4.11.3',12,6,'4.12.3',15,8,'4.13.1',6,1,'4.14.5',11,5,'4.15.3',12,6,'4.16.3',6,7,2.1,5.9,18,51,84,21)")>
     <InlineData(11, "1|1|2|3", 42, "", " INSERT INTO  [subPhi] (Som_o,Som_s,Som_a,Som_d,Dep_o,Dep_s,Dep_a,Dep_d,Anx_o,Anx_s,Anx_a,Anx_d,Psd_o,Psd_s,Psd_a,Psd_d,Hyp_o,Hyp_s,Hyp_a,Hyp_d,Unr_o,Unr_s,Unr_a,Unr_d,Hma_o,Hma_s,Hma_a,Hma_d,Q_o,Q_s,Q_a,Q_d,Lie_o,Lie_s,Lie_a,Lie_d,F_o,F_s,F_a,F_d,Total_d)  VALUES (12,64,'*','',8,48,'','11.2.4',12,60,'*','11.3.2',11,62,'*','11.4.2',10,59,'','11.5.3',13,69,'*','',9,56,'','11.7.3',42,123,'**','11.8.1',1,39,'','11.9.3',13,98,'**','11.10.1','11.11.5')")>
     <InlineData(12, "1|2|3|4|5", 18, "", " INSERT INTO  [subScl90] (Total_o,Total_ave,Nst_o,Pst_o,Pst_ave,Som_o,Som_ave,Som_a,Som_d,Obs_o,Obs_ave,Obs_a,Obs_d,Int_o,Int_ave,Int_a,Int_d,Dep_o,Dep_ave,Dep_a,Dep_d,Anx_o,Anx_ave,Anx_a,Anx_d,Hos_o,Hos_ave,Hos_a,Hos_d,Pno_o,Pno_ave,Pno_a,Pno_d,Par_o,Par_ave,Par_a,Par_d,Psy_o,Psy_ave,Psy_a,Psy_d,Other_o,Other_ave,Other_a)  VALUES (270,3,18,72,3.5,32,2.67,'中','12.1.3',35,3.5,'重','12.2.4',18,2,'轻','12.3.2',43,3.31,'中','12.4.3',27,2.7,'中','12.5.3',15,2.5,'中','12.6.3',27,3.86,'重','12.7.4',16,2.67,'中','12.8.3',31,3.1,'中','12.9.3',26,3.71,'重')")>
     <InlineData(13, "2", 63, "@@@@", " INSERT INTO  [subUpi] (Total_o,Total_a1,Total_a2,Total_a3,Total_a4,Total_a5,Total_a6,Total_a7,Total_a8)  VALUES (56,'第一类结果：有明显的心理问题,请尽快到咨询机构面谈！','第二十五题做肯定回答：想轻生。','第八题做肯定回答：自己的过去和家庭是不幸的。','第十六题做肯定回答：常常失眠。','第二十六题做肯定回答：对任何事情都没有兴趣。','辅助题第一题做肯定回答：至今为止，感到在自身健康方面有问题。','辅助题第二题做肯定回答：曾经觉得心理卫生方面有问题。','辅助题第三题做肯定回答：至今为止，曾经接受过心理卫生的咨询和治疗。')")>
@@ -37,7 +38,7 @@ Public Class Jobs2To30Tests
     <InlineData(18, "1|2|3", 8, "", " INSERT INTO  [subHamd] (Total_o,Total_a,Total_d,Jl_o,Tz_o,Rsza_o,Rybh_o,Zz_o,Smza_o,Jwg_o,Qszz_o)  VALUES (24,'可能有中度的抑郁症状','18.1.3',6,0,8,2,2,3,3,0)")>
     <InlineData(19, "2", 13, "", " INSERT INTO  [subBdi] (Total_o,Total_a,Total_d)  VALUES (13,'轻度','19.1.2')")>
     <InlineData(20, "1|2|3|4", 5, "", " INSERT INTO  [subCes] (Total_o,Total_a,Total_d)  VALUES (18,'可能有抑郁症状','20.1.2')")>
-    <InlineData(21, "2|1", 5, "", " INSERT INTO  [subNdi] (Total_o,Total_a,Total_d)  VALUES (9,'内因性忧郁症','21.1.2')")>
+    <InlineData(21, "2|1", 5, "", " INSERT INTO  [subNdi] (Total_o,Total_a,Total_d)  VALUES (9,'内因性忧郁症','21.1.1')")>
     <InlineData(22, "1|2|3|4", 5, "", " INSERT INTO  [subSas] (Total_o,Total_s,Total_a,Total_d)  VALUES (61,76.25,'有（重度）焦虑症状','22.1.4')")>
     <InlineData(23, "1|2|3|4", 5, "", " INSERT INTO  [subStai1] (Total_o,Total_a,Total_d)  VALUES (46,'目前无焦虑状态','23.1.1')")>
     <InlineData(24, "1|2|3|4", 5, "", " INSERT INTO  [subStai2] (Total_o,Total_a,Total_d)  VALUES (50,'通常有（轻度）焦虑特质','24.1.2')")>
@@ -157,8 +158,8 @@ Public Class Jobs2To30Tests
     End Sub
 
     ' Age picks the Group norm row: the first age limit (11 to 15, then 100) at or above it; above 100
-    ' none, leaving IQ unset. Counts outside the row's range give the two open bands. Item 38 is keyed
-    ' 月, which no answer a..g matches, so the full key scores 59.
+    ' none, leaving IQ unset. Counts outside the row's range give the two open bands; the full key
+    ' scores all 60.
     <Theory>
     <InlineData(11, "c", 60, 19, "106")>
     <InlineData(12, "c", 60, 19, "102")>
@@ -167,7 +168,7 @@ Public Class Jobs2To30Tests
     <InlineData(15, "c", 60, 19, "86")>
     <InlineData(101, "c", 60, 19, Nothing)>
     <InlineData(12, "a|b|c|d|e", 12, 7, "80以下")>
-    <InlineData(12, "c|e|a|c|c|e|d|e|b|a|g|c|d|c|d|c|c|c|c|d|e|d|b|c|e|a|d|c|d|c|b|d|d|d|c|c|e|a|b|c|d|c|d|a|d|b|d|b|e|b|a|d|d|b|c|b|c|a|e|c", 1, 59, "165以上")>
+    <InlineData(12, "c|e|a|c|c|e|d|e|b|a|g|c|d|c|d|c|c|c|c|d|e|d|b|c|e|a|d|c|d|c|b|d|d|d|c|c|e|e|b|c|d|c|d|a|d|b|d|b|e|b|a|d|d|b|c|b|c|a|e|c", 1, 60, "165以上")>
     Public Sub GroupAgePicksNormRow(ByVal age As Integer, ByVal unit As String, ByVal times As Integer, ByVal count As Integer, ByVal iq As String)
         Dim r() As Object = Run("Group", age & "|男|小学", Items(unit, times))
         Assert.Equal(count, CInt(r(2)))
