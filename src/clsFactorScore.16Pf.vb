@@ -115,7 +115,7 @@ Partial Public Class clsFactorScore
                 Next
             Next
             If SplitClientInfo(vInfo) Then
-                vAns = Split(vAnswer, "|")
+                vAns = Split(vAnswer, g_AnswerSplitChar)
                 ' Any other answer count returns False with the reset outputs.
                 If vAns.Length = 187 Then
                     For i = vKeysA.GetLowerBound(0) To vKeysA.GetUpperBound(0)

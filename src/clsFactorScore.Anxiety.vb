@@ -30,7 +30,7 @@ Partial Public Class clsFactorScore
             ' False with vFactor at 0.
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 ' The answer string is "|"-separated, with item n at index n - 1. Any count other
                 ' than 20 returns False without scoring.
@@ -94,7 +94,7 @@ Partial Public Class clsFactorScore
             vFactor = 0
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 20 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)
@@ -159,7 +159,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 14 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)
@@ -230,7 +230,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 21 Then
                     For i = MySplit.GetLowerBound(0) To MySplit.GetUpperBound(0)
@@ -282,7 +282,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 48 Then
                     ' Answers come in pairs, one pair per item for 24 items. The first value of
@@ -347,7 +347,7 @@ Partial Public Class clsFactorScore
             vFactor = 0
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 12 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)
@@ -420,7 +420,7 @@ Partial Public Class clsFactorScore
             Next
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 210 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)
@@ -513,7 +513,7 @@ Partial Public Class clsFactorScore
             vFactor = 0
             If SplitClientInfo(vInfo) = True Then
                 'Split答案
-                MySplit = VB.Split(vAnswer, "|")
+                MySplit = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If MySplit.Length = 28 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)

@@ -46,7 +46,7 @@ Partial Public Class clsFactorScore
             ' On failure the outputs have already been resized and zeroed, so the caller sees zero
             ' factors together with False.
             If SplitClientInfo(vInfo) Then   '答案项分解是否成功
-                aryAnswer = Split(vAnswer, "|")
+                aryAnswer = Split(vAnswer, g_AnswerSplitChar)
                 If aryAnswer.Length = 48 Then  '答案长度是否等于48
                     For i = aryFactor.GetLowerBound(0) To aryFactor.GetUpperBound(0)
                         aryItem = Split(aryFactor(i), ",")
@@ -298,7 +298,7 @@ Partial Public Class clsFactorScore
             vFactor = 0
 
             If SplitClientInfo(vInfo) Then   '答案项分解是否成功
-                aryAnswer = Split(vAnswer, "|")
+                aryAnswer = Split(vAnswer, g_AnswerSplitChar)
                 If aryAnswer.Length = 54 Then   '答案长度是否等于54
                     For i = aryItem.GetLowerBound(0) To aryItem.GetUpperBound(0)
                         For j = aryItem.GetLowerBound(1) To aryItem.GetUpperBound(1)
@@ -373,7 +373,7 @@ Partial Public Class clsFactorScore
 
 
             If SplitClientInfo(vInfo) Then   '答案项分解是否成功
-                aryAnswer = Split(vAnswer, "|")
+                aryAnswer = Split(vAnswer, g_AnswerSplitChar)
                 If aryAnswer.Length = 60 Then   '答案长度是否等于60
                     For i = aryFactor.GetLowerBound(0) To aryFactor.GetUpperBound(0)
                         For j = aryFactor.GetLowerBound(1) To aryFactor.GetUpperBound(1)
@@ -482,7 +482,7 @@ Partial Public Class clsFactorScore
 
 
             If SplitClientInfo(vInfo) Then   '答案项分解是否成功
-                aryAnswer = Split(vAnswer, "|")
+                aryAnswer = Split(vAnswer, g_AnswerSplitChar)
                 If aryAnswer.Length = 14 Then   '答案长度是否等于14
                     ' Answer 1 scores 1 and answer 2 scores 0. These items are not bounds-checked,
                     ' so for example an answer of 3 subtracts 1 without raising an error.

@@ -19,7 +19,7 @@ Partial Public Class clsFactorScore
       Try
          vFactor = 0
          If SplitClientInfo(vInfo) Then
-            txt = Split(vAnswer, "|")
+            txt = Split(vAnswer, g_AnswerSplitChar)
             If txt.Length = 30 Then
                For i = txt.GetLowerBound(0) To txt.GetUpperBound(0)
                   ' Each answer adds 2 minus its code, so code 1 adds 1, code 2 adds 0 and higher
@@ -112,7 +112,7 @@ Partial Public Class clsFactorScore
             vFactorA(i) = 0
          Next
          If SplitClientInfo(vInfo) Then
-            txt = Split(vAnswer, "|")
+            txt = Split(vAnswer, g_AnswerSplitChar)
             If txt.Length = 13 Then
                For i = factorQuestion.GetLowerBound(0) To factorQuestion.GetUpperBound(0)
                   For j = factorQuestion.GetLowerBound(1) To factorQuestion.GetUpperBound(1)
@@ -181,7 +181,7 @@ Partial Public Class clsFactorScore
       Try
          vFactor = 0
          If SplitClientInfo(vInfo) Then
-            txt = Split(vAnswer, "|")
+            txt = Split(vAnswer, g_AnswerSplitChar)
             If txt.Length = 13 Then
                For i = factorBase.GetLowerBound(0) To factorBase.GetUpperBound(0)
                   iTmp = Split(factorBase(i), ",")
@@ -227,7 +227,7 @@ Partial Public Class clsFactorScore
       Try
          vFactor = 0
          If SplitClientInfo(vInfo) Then
-            txt = Split(vAnswer, "|")
+            txt = Split(vAnswer, g_AnswerSplitChar)
             If txt.Length = 30 Then
                For i = txt.GetLowerBound(0) To txt.GetUpperBound(0)
                   ' Only answers coded 1 score a point, so the total runs from 0 to 30.
@@ -306,7 +306,7 @@ Partial Public Class clsFactorScore
             vFactorA(i) = 0
          Next
          If SplitClientInfo(vInfo) Then
-            txt = Split(vAnswer, "|")
+            txt = Split(vAnswer, g_AnswerSplitChar)
             ' Answers 1 to 26 feed slots 1 to 3 and the behaviour items start at answer 27, so
             ' both parts read separate answers. Any other answer count returns False.
             If txt.Length = 146 Then

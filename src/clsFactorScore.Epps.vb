@@ -67,7 +67,7 @@ Partial Public Class clsFactorScore
                 vDoctorIdeaA(i) = ""
             Next
             If SplitClientInfo(vInfo) Then
-                vAns = Split(vAnswer, "|")
+                vAns = Split(vAnswer, g_AnswerSplitChar)
                 If vAns.Length = 225 Then
                     ' A non-numeric answer throws and the Catch returns False.
                     For i = 0 To 14

@@ -102,7 +102,7 @@ Partial Public Class clsFactorScore
     ''' </summary>
     Private Function GetEpqScaleScore(ByVal vAnswer As String, ByVal vKeyA() As String, ByVal vAgeA() As Integer, _
                                       ByVal vNormA(,) As Single, ByRef vFactorA(,) As Single) As Boolean
-        Dim answerA() As String = Split(vAnswer, "|")
+        Dim answerA() As String = Split(vAnswer, g_AnswerSplitChar)
         If answerA.Length <> 88 Then
             Return False
         End If

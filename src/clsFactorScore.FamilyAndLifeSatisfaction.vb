@@ -33,7 +33,7 @@ Partial Public Class clsFactorScore
 			
 			Options = Split(vAnswer, g_AnswerSpecialSplitChar)
 			If SplitClientInfo(vInfo) Then    '切分 client Info
-				sOptions = Split(Options(0), "|")
+				sOptions = Split(Options(0), g_AnswerSplitChar)
 				If sOptions.Length = 14 Then
 					'Read options and fill in option items
 					For tempi = issi_Idx3.GetLowerBound(0) To issi_Idx3.GetUpperBound(0)
@@ -49,7 +49,7 @@ Partial Public Class clsFactorScore
 						' must hold at least nine items, otherwise the index error makes the call
 						' return False.
 						If CInt(sOptions(8 + tempi)) = 2 Then 'have child
-							tempIdx = Split(Options(tempi), "|")
+							tempIdx = Split(Options(tempi), g_AnswerSplitChar)
 							For tempj = 0 To 8
 								If CInt(tempIdx(tempj)) = 1 Then
 									' Each answer of 1 among the nine adds one to factor 0 only.
@@ -108,7 +108,7 @@ Partial Public Class clsFactorScore
 			Next 'tempi
 			
 			If SplitClientInfo(vInfo) Then    '切分 client Info
-				Options = Split(vAnswer, "|")
+				Options = Split(vAnswer, g_AnswerSplitChar)
 				If Options.Length = 20 Then
 					'Read options and fill in option items
 					Dim dindx As Integer = 0
@@ -157,7 +157,7 @@ Partial Public Class clsFactorScore
 			Next 'tempi
 			
 			If SplitClientInfo(vInfo) Then
-				Options = Split(vAnswer, "|")
+				Options = Split(vAnswer, g_AnswerSplitChar)
 				If Options.Length = 90 Then
 					For tempi = strFactorItem.GetLowerBound(0) To strFactorItem.GetUpperBound(0)
 						For tempj = strFactorItem.GetLowerBound(1) To strFactorItem.GetUpperBound(1)
@@ -223,7 +223,7 @@ Partial Public Class clsFactorScore
 			Next 'tempi
 			
 			If SplitClientInfo(vInfo) Then
-				Options = Split(vAnswer, "|")
+				Options = Split(vAnswer, g_AnswerSplitChar)
 				If Options.Length = 124 Then
 					'原始分
 					For tempi = OlsonSelectTableKey.GetLowerBound(0) To OlsonSelectTableKey.GetUpperBound(0)
@@ -311,7 +311,7 @@ Partial Public Class clsFactorScore
 			'init
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				Options = Split(vAnswer, "|")
+				Options = Split(vAnswer, g_AnswerSplitChar)
 				' When the count is not 5, vFactor is 0 but vAppraise and vDoctorIdea keep the
 				' caller's values.
 				If Options.Length = 5 Then
@@ -369,7 +369,7 @@ Partial Public Class clsFactorScore
 			'init
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				Options = Split(vAnswer, "|")
+				Options = Split(vAnswer, g_AnswerSplitChar)
 				If Options.Length = 20 Then
 					'Read options and fill in option items
 					For tempi = polarArray.GetLowerBound(0) To polarArray.GetUpperBound(0)

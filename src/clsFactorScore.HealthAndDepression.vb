@@ -37,7 +37,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 28) Then
 					For i = 0 To 3
 						For j = 0 To 6
@@ -132,7 +132,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 195) Then
 					j = 0
 					For i = DataA.GetLowerBound(0) To DataA.GetUpperBound(0)
@@ -189,7 +189,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 20) Then
 					For i = ItemFactorA.GetLowerBound(0) To ItemFactorA.GetUpperBound(0)
 						If (i = 0) Then
@@ -264,7 +264,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 24) Then
 					For i = ItemFactorA.GetLowerBound(0) To ItemFactorA.GetUpperBound(0)
 						ItemIDA = Split(ItemFactorA(i), ",")
@@ -320,7 +320,7 @@ Partial Public Class clsFactorScore
 			vFactor = 0
 			success = SplitClientInfo(vInfo)
 			If success Then
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 13) Then
 					For i = DataA.GetLowerBound(0) To DataA.GetUpperBound(0)
 						' Each of the 13 answers scores its value minus 1.
@@ -380,7 +380,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 20) Then
 					For i = ItemFactorA.GetLowerBound(0) To ItemFactorA.GetUpperBound(0)
 						ItemIDA = Split(ItemFactorA(i), ",")
@@ -442,7 +442,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 10) Then
 					For i = ItemFactorA.GetLowerBound(0) To ItemFactorA.GetUpperBound(0)
 						ItemIDA = Split(ItemFactorA(i), ",")
@@ -514,7 +514,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 20) Then
 					For i = ItemFactorA.GetLowerBound(0) To ItemFactorA.GetUpperBound(0)
 						ItemIDA = Split(ItemFactorA(i), ",")

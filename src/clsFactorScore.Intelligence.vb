@@ -37,7 +37,7 @@ Partial Public Class clsFactorScore
             ReDim vFactorA(7)
 
             If SplitClientInfo(vInfo) Then
-                arrAns = Split(vAnswer, "|")
+                arrAns = Split(vAnswer, g_AnswerSplitChar)
 
                 If arrAns.Length = 60 Then
 
@@ -104,7 +104,7 @@ Partial Public Class clsFactorScore
             vFactor = 0
 
             If SplitClientInfo(vInfo) Then
-                arrAns = Split(vAnswer, "|")
+                arrAns = Split(vAnswer, g_AnswerSplitChar)
 
                 ' Any other answer count returns False with vFactor left at 0.
                 If arrAns.Length = 36 Then
@@ -147,7 +147,7 @@ Partial Public Class clsFactorScore
             vFactor = 0
 
             If SplitClientInfo(vInfo) Then
-                arrAns = Split(vAnswer, "|")
+                arrAns = Split(vAnswer, g_AnswerSplitChar)
 
                 If arrAns.Length = 60 Then
 

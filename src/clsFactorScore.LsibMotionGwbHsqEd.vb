@@ -21,7 +21,7 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If SplitClientInfo(vInfo) Then
-                Dim arrTmp As String() = Split(vAnswer, "|")
+                Dim arrTmp As String() = Split(vAnswer, g_AnswerSplitChar)
                 If arrTmp.Length = 12 Then
                     For i As Integer = arrFactor.GetLowerBound(0) To arrFactor.GetUpperBound(0)
                         Dim tmpArrCur() As String = Split(arrFactor(i), ",")
@@ -76,7 +76,7 @@ Partial Public Class clsFactorScore
                 vFactorA(index) = 0
             Next
             If SplitClientInfo(vInfo) Then
-                Dim arrAnswer As String() = Split(vAnswer, "|")
+                Dim arrAnswer As String() = Split(vAnswer, g_AnswerSplitChar)
                 If arrAnswer.Length = 10 Then
                     For i As Integer = arrTmpScore.GetLowerBound(0) To arrTmpScore.GetUpperBound(0)
                         For j As Integer = arrTmpScore.GetLowerBound(1) To arrTmpScore.GetUpperBound(1)
@@ -141,7 +141,7 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If SplitClientInfo(vInfo) Then
-                Dim arrTmp As String() = Split(vAnswer, "|")
+                Dim arrTmp As String() = Split(vAnswer, g_AnswerSplitChar)
                 If arrTmp.Length = 33 Then
                     For i As Integer = arrFactor.GetLowerBound(0) To arrFactor.GetUpperBound(0)
                         Dim tmpArrCur() As String = Split(arrFactor(i), ",")
@@ -193,7 +193,7 @@ Partial Public Class clsFactorScore
                 ' Only the text before the first "@@" is scored. It must hold exactly 36
                 ' "|"-separated fields, which are read here by 0-based position.
                 Dim arrAnswer As String() = Split(vAnswer, g_AnswerSpecialSplitChar)
-                Dim arrOther As String() = Split(arrAnswer(0), "|")
+                Dim arrOther As String() = Split(arrAnswer(0), g_AnswerSplitChar)
                 If arrOther.Length = 36 Then
                     '1.家庭幸福
                     For i = 2 To 11
@@ -408,7 +408,7 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If SplitClientInfo(vInfo) Then
-                Dim arrTmp As String() = Split(vAnswer, "|")
+                Dim arrTmp As String() = Split(vAnswer, g_AnswerSplitChar)
                 If arrTmp.Length = 5 Then
                     For i = arrTmp.GetLowerBound(0) To arrTmp.GetUpperBound(0)
                         ' Each answer counts one less than its value, so five answers of 3 give

@@ -79,7 +79,7 @@ Partial Public Class clsFactorScore
             Next
 
             If Me.SplitClientInfo(vInfo) Then
-                answerA = Split(vAnswer, "|")
+                answerA = Split(vAnswer, g_AnswerSplitChar)
                 If answerA.Length = 566 Or answerA.Length = 399 Then
                     For i = answerA.GetLowerBound(0) To answerA.GetUpperBound(0)
                         If answerA(i) <> "1" And answerA(i) <> "2" Then vFactorA(0, 0) += 1

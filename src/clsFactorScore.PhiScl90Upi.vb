@@ -44,7 +44,7 @@ Partial Public Class clsFactorScore
 
             If Flag Then
                 Dim AnswerA() As String
-                AnswerA = Split(vAnswer, "|")
+                AnswerA = Split(vAnswer, g_AnswerSplitChar)
                 ' A wrong answer count, or any non-numeric answer caught below, makes the function
                 ' return False.
                 If AnswerA.Length <> 168 Then Exit Try
@@ -394,7 +394,7 @@ Partial Public Class clsFactorScore
 
             If Flag Then
                 Dim AnswerA() As String
-                AnswerA = Split(vAnswer, "|")
+                AnswerA = Split(vAnswer, g_AnswerSplitChar)
                 ' Leaving here returns False.
                 If AnswerA.Length <> 90 Then Exit Function
 
@@ -508,7 +508,7 @@ Partial Public Class clsFactorScore
             '前二十五题
             If SplitClientInfo(vInfo) Then
                 Dim TmpA() As String
-                TmpA = Split(AnswerA(0), "|")
+                TmpA = Split(AnswerA(0), g_AnswerSplitChar)
                 If TmpA.Length <> 63 Then Exit Function
 
                 '判断是否为第一类结果

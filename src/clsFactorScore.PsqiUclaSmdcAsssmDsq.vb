@@ -25,7 +25,7 @@ Partial Public Class clsFactorScore
             feedBackA = Split(vAnswer, g_AnswerSpecialSplitChar)
 
             If Me.SplitClientInfo(vInfo) Then
-                answerA = Split(feedBackA(0), "|")
+                answerA = Split(feedBackA(0), g_AnswerSplitChar)
                 If answerA.Length = 24 Then
                     ' Answer 15 (index 14) minus 1 serves as both the raw and the derived score.
                     vFactorA(0, 0) = CInt(answerA(14)) - 1
@@ -183,7 +183,7 @@ Partial Public Class clsFactorScore
             Next
 
             If Me.SplitClientInfo(vInfo) Then
-                answerA = Split(vAnswer, "|")
+                answerA = Split(vAnswer, g_AnswerSplitChar)
                 If answerA.Length = 20 Then
                     For i As Integer = factorA.GetLowerBound(0) To factorA.GetUpperBound(0)
                         Dim tmpFactorA() As String = Split(factorA(i), ",")
@@ -237,7 +237,7 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If Me.SplitClientInfo(vInfo) Then
-                answerA = Split(vAnswer, "|")
+                answerA = Split(vAnswer, g_AnswerSplitChar)
                 If answerA.Length = 8 Then
                     For i As Integer = answerA.GetLowerBound(0) To answerA.GetUpperBound(0)
                         vFactor += CInt(answerA(i)) - 1
@@ -351,7 +351,7 @@ Partial Public Class clsFactorScore
                 Next
             Next
             If Me.SplitClientInfo(vInfo) Then
-                answerA = Split(vAnswer, "|")
+                answerA = Split(vAnswer, g_AnswerSplitChar)
                 If answerA.Length = 88 Then
                     For i As Integer = factorA.GetLowerBound(0) To factorA.GetUpperBound(0)
                         ' Moves to the next dimension once the current one has received its count

@@ -30,7 +30,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
                 If AnswerA.Length = 30 Then
 
                     For i = AnswerA.GetLowerBound(0) To AnswerA.GetUpperBound(0)
@@ -101,7 +101,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If AnswerA.Length = 14 Then
 
@@ -170,7 +170,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
                 If AnswerA.Length = 67 Then
 
                     '计算CPRS总分,原先CPRS总分是保存在vFactorA(0)的值
@@ -230,7 +230,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If AnswerA.Length = 18 Then
                     '计算因子分
@@ -308,7 +308,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
                 If AnswerA.Length = 13 Then
 
                     For i = 0 To 10
@@ -371,7 +371,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If AnswerA.Length = 24 Then
 
@@ -448,7 +448,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) = True Then
 
-                AnswerA = VB.Split(vAnswer, "|")
+                AnswerA = VB.Split(vAnswer, g_AnswerSplitChar)
 
                 If AnswerA.Length = 34 Then
 

@@ -52,7 +52,7 @@ Partial Public Class clsFactorScore
 			success = SplitClientInfo(vInfo)
 			If success Then
 				
-				DataA = Split(vAnswer, "|")
+				DataA = Split(vAnswer, g_AnswerSplitChar)
 				If (DataA.Length = 60) Then
 					For i = ItemFactorA.GetLowerBound(0) To ItemFactorA.GetUpperBound(0)
 						ItemIDA = Split(ItemFactorA(i), ",")

@@ -40,7 +40,7 @@ Partial Public Class clsFactorScore
 			tAnswer = Split(vAnswer, g_AnswerSpecialSplitChar)
 			If SplitClientInfo(vInfo) Then
 				'//计算
-				tSplitInfo = Split(tAnswer(0), "|")
+				tSplitInfo = Split(tAnswer(0), g_AnswerSplitChar)
 				' Each of the 36 questions sends two codes, raw then converted, so 72 fields.
 				' Field 2n is question n+1 raw and field 2n+1 is question n+1 converted.
 				If tSplitInfo.Length = 72 Then
@@ -104,7 +104,7 @@ Partial Public Class clsFactorScore
 			ReDim vAppraiseA(13)
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 14 Then
 					'//计算
 					tAppraise1 = New String() {"没有", "轻度", "中度", "重度"}
@@ -146,7 +146,7 @@ Partial Public Class clsFactorScore
 			'//创建变量计算所需确定的内容
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 10 Then
 					'//计算
 					For tIndex = tAnswer.GetLowerBound(0) To tAnswer.GetUpperBound(0)
@@ -193,7 +193,7 @@ Partial Public Class clsFactorScore
 				vFactorA(tIndex) = 0
 			Next
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 14 Then
 					For tIndex = tQuestionNumberA.GetLowerBound(0) To tQuestionNumberA.GetUpperBound(0)
 						tSplitQNumberA = Split(tQuestionNumberA(tIndex), ",")
@@ -240,7 +240,7 @@ Partial Public Class clsFactorScore
 			ReDim vAppraiseA(10)
             vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
                 If tAnswer.Length = 10 Then
                     '//计算
                     For tIndex = 0 To 9
@@ -287,7 +287,7 @@ Partial Public Class clsFactorScore
 				vFactorA(tIndex) = 0
 			Next
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 10 Then
 					'//计算
 					For tIndex = tNumberGroupA.GetLowerBound(0) To tNumberGroupA.GetUpperBound(0)
@@ -338,7 +338,7 @@ Partial Public Class clsFactorScore
 				vFactorA(tIndex) = 0
 			Next
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 30 Then
 					'//计算
 					For tIndex = tQuestionNumberA.GetLowerBound(0) To tQuestionNumberA.GetUpperBound(0)
@@ -400,7 +400,7 @@ Partial Public Class clsFactorScore
 			'//创建变量计算所需确定的内容
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				' Only items 2 to 23 are scored; item 1, the unscored opening question, and
 				' items 24 and 25 only count toward the length check.
 				If tAnswer.Length = 25 Then
@@ -447,7 +447,7 @@ Partial Public Class clsFactorScore
 				vFactorA(tIndex) = 0
 			Next
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 19 Then
 					'//计算
 					For tIndex = 0 To 17
@@ -488,7 +488,7 @@ Partial Public Class clsFactorScore
 			'//创建变量计算所需确定的内容
 			vFactor = 0
 			If SplitClientInfo(vInfo) Then
-				tAnswer = Split(vAnswer, "|")
+				tAnswer = Split(vAnswer, g_AnswerSplitChar)
 				If tAnswer.Length = 30 Then
 					'//计算
 					For tIndex = tQuestionNumberA.GetLowerBound(0) To tQuestionNumberA.GetUpperBound(0)

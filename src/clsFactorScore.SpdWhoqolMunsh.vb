@@ -95,7 +95,7 @@ Partial Public Class clsFactorScore
             'A.分割到数组
             Dim strAnswers() As String
             ' A trailing "|" adds an empty field, so the count check below fails.
-            strAnswers = vAnswer.Split("|".ToCharArray)
+            strAnswers = vAnswer.Split(g_AnswerSplitChar.ToCharArray)
             '判断分割完后的数组得长度是否正确，条目总数
             bln_success = (strAnswers.Length = 28)
             If bln_success = False Then
@@ -211,7 +211,7 @@ Partial Public Class clsFactorScore
          Else
             'A.分割到数组
             Dim strAnswers() As String
-            strAnswers = vAnswer.Split("|".ToCharArray)
+            strAnswers = vAnswer.Split(g_AnswerSplitChar.ToCharArray)
             '判断分割完后的数组得长度是否正确，条目总数
             bln_success = (strAnswers.Length = 28)
             If bln_success = False Then
@@ -391,7 +391,7 @@ Partial Public Class clsFactorScore
          Else
             'A.分割到数组
             Dim strAnswers() As String
-            strAnswers = vAnswer.Split("|".ToCharArray)
+            strAnswers = vAnswer.Split(g_AnswerSplitChar.ToCharArray)
             '判断分割完后的数组得长度是否正确，条目总数
             bln_success = (strAnswers.Length = 28)
             If bln_success = False Then
@@ -613,7 +613,7 @@ Partial Public Class clsFactorScore
          Else
             '答案个数正确？
             Dim strInfo() As String
-            strInfo = strAnswers(0).Split("|".ToCharArray)
+            strInfo = strAnswers(0).Split(g_AnswerSplitChar.ToCharArray)
             ' The highest item read is 100, but exactly 103 fields are required.
             bln_success = (strInfo.Length = 103)
             If bln_success = False Then
@@ -701,7 +701,7 @@ Partial Public Class clsFactorScore
          If bln_success = False Then
          Else
             'A.分割到数组
-            strArray = vAnswer.Split("|".ToCharArray)
+            strArray = vAnswer.Split(g_AnswerSplitChar.ToCharArray)
             '判断分割完后的数组的长度是否正确
             bln_success = (strArray.Length = 24)
             If bln_success = False Then

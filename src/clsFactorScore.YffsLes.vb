@@ -44,7 +44,7 @@ Partial Public Class clsFactorScore
 
             If SplitClientInfo(vInfo) Then
 
-                ss = Split(vAnswer, "|")
+                ss = Split(vAnswer, g_AnswerSplitChar)
                 ' Expects 62 items as answer and direction pairs. Item n's answer is at index 2n-2
                 ' and its direction at 2n-1.
                 If UBound(ss) = 123 Then
@@ -170,7 +170,7 @@ Partial Public Class clsFactorScore
             Next i
 
             If SplitClientInfo(vInfo) = True Then
-                ss = Split(vAnswer, "|")
+                ss = Split(vAnswer, g_AnswerSplitChar)
                 If UBound(ss) = 64 Then
 
                     For i = 0 To conFactorCount
