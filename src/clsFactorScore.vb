@@ -5,13 +5,13 @@ Partial Public Class clsFactorScore
     '2013年8月24日              新建    
 
     Private Function SplitClientInfo(ByVal vInfo As String) As Boolean
-        Dim c() As String
+        Dim arrInfo() As String
         Try
             If vInfo.Length > 0 Then
-                c = Split(vInfo, g_AnswerSplitChar)
-                m_ClientInfo.sngAge = CSng(c(0))
-                m_ClientInfo.strSex = CStr(c(1))
-                m_ClientInfo.strEducation = CStr(c(2))
+                arrInfo = Split(vInfo, g_AnswerSplitChar)
+                m_ClientInfo.sngAge = CSng(arrInfo(0))
+                m_ClientInfo.strSex = arrInfo(1)
+                m_ClientInfo.strEducation = arrInfo(2)
                 Return True
             Else
                 ' These defaults also return False, the same result as a parse failure.
