@@ -17,8 +17,7 @@ Partial Public Class clsFactorScore
                                 "-4,-8,-16,20,-24,-28,32,36,-40,-44,-48,-52,-54,58,-60,-64,-70,-79,-83,87"}
         ' Upper ages of the groups 16-19, 20-29, 30-39, 40-49, 50-59; older takes the last group.
         Dim ageA() As Integer = {19, 29, 39, 49, 59}
-        ' Mean and SD of P, E, N and L, one row per age group, the male rows first. Not yet checked
-        ' against the manual's table.
+        ' Mean and SD of P, E, N and L, one row per age group, the male rows first.
         Dim normA(,) As Single = {{6.61, 3.35, 11.34, 4.39, 12.08, 5.06, 9.92, 3.93}, _
                                   {5.94, 3.3, 10.58, 4.37, 11.36, 5.07, 10.78, 4.16}, _
                                   {5.29, 3.14, 10.1, 4.3, 10.93, 5.14, 12.2, 4.1}, _
@@ -65,15 +64,14 @@ Partial Public Class clsFactorScore
     ''' from the children's norms in column 1.
     ''' </summary>
     Public Function GetXepqFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA(,) As Single) As Boolean
-        ' Items per scale P, E, N, L, signed as in the adult key. Not yet checked against the manual.
+        ' Items per scale P, E, N, L, signed as in the adult key.
         Dim keyA() As String = {"3,7,12,15,19,23,-27,31,35,39,43,47,51,-55,59,63,67,75", _
                                 "1,5,-9,13,17,21,25,29,33,-37,41,45,49,53,57,61,65,69,73,77,79,81,83,85,87", _
                                 "2,6,10,14,18,22,26,30,34,38,42,46,50,54,58,62,66,70,74,78,82,86,88", _
                                 "-4,8,-11,-16,-20,24,-28,32,-36,40,-44,48,-52,56,-60,64,-68,-71,-72,-76,80,-84"}
         ' Upper ages of the groups 7-8, 9-10, 11-12; older takes the 13-15 group.
         Dim ageA() As Integer = {8, 10, 12}
-        ' Mean and SD of P, E, N and L, one row per age group, the boys' rows first. Not yet checked
-        ' against the manual's table.
+        ' Mean and SD of P, E, N and L, one row per age group, the boys' rows first.
         Dim normA(,) As Single = {{6.2, 3.6, 17.6, 3.5, 10.3, 4.6, 17, 3.6}, _
                                   {5.6, 3.3, 17.9, 3.5, 10.6, 4.6, 16.3, 3.8}, _
                                   {5.2, 3.1, 17.9, 3.6, 11.2, 4.7, 15.4, 4}, _
