@@ -66,7 +66,7 @@ Partial Public Class clsFactorScore
                     ' including an empty one, falls to the female tables.
                     If m_ClientInfo.strSex = "男" Then '计算男性团体T分
                         Select Case m_ClientInfo.sngAge
-                            Case Is < CStr(6)
+                            Case Is < 6
                                 ' In every table, row 0 is subtracted from a factor's per-item
                                 ' score and row 1 divides the difference (see the T formula
                                 ' below). Column i belongs to factor i.
@@ -83,9 +83,8 @@ Partial Public Class clsFactorScore
                                 aryStat10(1, 3) = 0.65
                                 aryStat10(1, 4) = 0.61
                                 aryStat10(1, 5) = 0.4
-                                aryStatDM = aryStat10
-                                aryStatD = aryStatDM
-                            Case Is < CStr(9)
+                                aryStatD = aryStat10
+                            Case Is < 9
                                 ReDim aryStat13(1, 5)
                                 aryStat13(0, 0) = 0.5
                                 aryStat13(0, 1) = 0.64
@@ -99,9 +98,8 @@ Partial Public Class clsFactorScore
                                 aryStat13(1, 3) = 0.6
                                 aryStat13(1, 4) = 0.51
                                 aryStat13(1, 5) = 0.46
-                                aryStatDM = aryStat13
-                                aryStatD = aryStatDM
-                            Case Is < CStr(12)
+                                aryStatD = aryStat13
+                            Case Is < 12
                                 ReDim aryStat16(1, 5)
                                 aryStat16(0, 0) = 0.53
                                 aryStat16(0, 1) = 0.54
@@ -115,9 +113,8 @@ Partial Public Class clsFactorScore
                                 aryStat16(1, 3) = 0.6
                                 aryStat16(1, 4) = 0.47
                                 aryStat16(1, 5) = 0.44
-                                aryStatDM = aryStat16
-                                aryStatD = aryStatDM
-                            Case Is < CStr(15)
+                                aryStatD = aryStat16
+                            Case Is < 15
                                 ReDim aryStat19(1, 5)
                                 aryStat19(0, 0) = 0.49
                                 aryStat19(0, 1) = 0.66
@@ -131,8 +128,7 @@ Partial Public Class clsFactorScore
                                 aryStat19(1, 3) = 0.54
                                 aryStat19(1, 4) = 0.59
                                 aryStat19(1, 5) = 0.45
-                                aryStatDM = aryStat19
-                                aryStatD = aryStatDM
+                                aryStatD = aryStat19
                             Case Else
                                 ReDim aryStatDM(1, 5)
                                 aryStatDM(0, 0) = 0.47
@@ -152,7 +148,7 @@ Partial Public Class clsFactorScore
                     Else
                         '计算女性团体T分
                         Select Case m_ClientInfo.sngAge
-                            Case Is < CStr(6)
+                            Case Is < 6
                                 ReDim aryStatDF(1, 5)
                                 aryStatDF(0, 0) = 0.49
                                 aryStatDF(0, 1) = 0.62
@@ -167,7 +163,7 @@ Partial Public Class clsFactorScore
                                 aryStatDF(1, 4) = 0.59
                                 aryStatDF(1, 5) = 0.56
                                 aryStatD = aryStatDF
-                            Case Is < CStr(9)
+                            Case Is < 9
                                 ReDim aryStatDF(1, 5)
                                 aryStatDF(0, 0) = 0.41
                                 aryStatDF(0, 1) = 0.45
@@ -182,7 +178,7 @@ Partial Public Class clsFactorScore
                                 aryStatDF(1, 4) = 0.66
                                 aryStatDF(1, 5) = 0.35
                                 aryStatD = aryStatDF
-                            Case Is < CStr(12)
+                            Case Is < 12
                                 ReDim aryStatDF(1, 5)
                                 aryStatDF(0, 0) = 0.4
                                 aryStatDF(0, 1) = 0.43
@@ -197,7 +193,7 @@ Partial Public Class clsFactorScore
                                 aryStatDF(1, 4) = 0.57
                                 aryStatDF(1, 5) = 0.34
                                 aryStatD = aryStatDF
-                            Case Is < CStr(15)
+                            Case Is < 15
                                 ReDim aryStatDF(1, 5)
                                 aryStatDF(0, 0) = 0.39
                                 aryStatDF(0, 1) = 0.44

@@ -12,7 +12,7 @@ Partial Public Class clsFactorScore
       Dim rv As Boolean = False
       Dim i As Integer
       Dim txt() As String
-      Dim sex As Integer
+      Dim eduRow As Integer
       Dim factorA(,) As Integer
       Dim AppraiseA() As String
       Dim j As Integer
@@ -28,12 +28,12 @@ Partial Public Class clsFactorScore
                Next
 
                ' Row 0 is for 文盲, row 1 is for 小学, and row 2 is for any other education value.
-               sex = 2
+               eduRow = 2
                Select Case m_ClientInfo.strEducation
                   Case "文盲"
-                     sex = 0
+                     eduRow = 0
                   Case "小学"
-                     sex = 1
+                     eduRow = 1
                End Select
 
                ' Each row's thresholds fall from left to right. The first threshold the score
@@ -59,7 +59,7 @@ Partial Public Class clsFactorScore
                vAppraise = AppraiseA(AppraiseA.GetUpperBound(0))
                vDoctorIdea = "48.1.4"
                For j = factorA.GetLowerBound(1) To factorA.GetUpperBound(1)
-                  If vFactor >= factorA(sex, j) Then
+                  If vFactor >= factorA(eduRow, j) Then
                      vAppraise = AppraiseA(j)
                      vDoctorIdea = "48.1." & (j + 1).ToString
                      Exit For
@@ -220,7 +220,7 @@ Partial Public Class clsFactorScore
       Dim rv As Boolean = False
       Dim i As Integer
       Dim txt() As String
-      Dim sex As Integer
+      Dim eduRow As Integer
       Dim factorA(,) As Integer
       Dim AppraiseA() As String
       Dim j As Integer
@@ -234,12 +234,12 @@ Partial Public Class clsFactorScore
                   If CInt(txt(i)) = 1 Then vFactor = vFactor + 1
                Next
 
-               sex = 2
+               eduRow = 2
                Select Case m_ClientInfo.strEducation
                   Case "文盲"
-                     sex = 0
+                     eduRow = 0
                   Case "小学"
-                     sex = 1
+                     eduRow = 1
                End Select
 
                ' These use the same rows and the same first-reached rule as the BSSD table, with
@@ -263,7 +263,7 @@ Partial Public Class clsFactorScore
                vAppraise = AppraiseA(AppraiseA.GetUpperBound(0))
                vDoctorIdea = "51.1.4"
                For j = factorA.GetLowerBound(1) To factorA.GetUpperBound(1)
-                  If vFactor >= factorA(sex, j) Then
+                  If vFactor >= factorA(eduRow, j) Then
                      vAppraise = AppraiseA(j)
                      vDoctorIdea = "51.1." & (j + 1).ToString
                      Exit For
@@ -291,8 +291,6 @@ Partial Public Class clsFactorScore
       Dim pointA() As Integer
       Dim cateA(,) As Integer
       Dim cate As Integer
-      Dim factorValue(,) As Integer
-      Dim idea() As String
       Dim iTmp() As String
       Dim j As Integer
       Dim ques() As String
@@ -331,34 +329,26 @@ Partial Public Class clsFactorScore
                   If m_ClientInfo.sngAge < 12 Then
                      cate = 52
                      ques = New String() {"37,55,56,66,73,76,92,103,108", "38,40,44,57,58,59,60,61,71,76,78,104,121,122,124,136,145", "39,98,102,104,108,113,119,136", "35,39,43,72,73,76,80,99,109,113,116,117,118,125,126,133", "75,77,80,82,83,84,87,88,110", "51,60,64,68,74,97,135,144", "27,34,36,39,43,46,67,94,95,97", "29,33,42,45,48,49,51,53,63,69,74,80,101,107,119,120,121,123,126,127,128,130,137", "46,47,49,65,69,100,105,114,115,123,134,139"}
-                     factorValue = {{2, 6}, {2, 10}, {2, 6}, {2, 9}, {1, 7}, {2, 6}, {4, 11}, {6, 20}, {2, 8}}
-                     idea = ques
-                     cateA = factorValue
+                     cateA = {{2, 6}, {2, 10}, {2, 6}, {2, 9}, {1, 7}, {2, 6}, {4, 11}, {6, 20}, {2, 8}}
                   Else
                      cate = 53
                      ques = New String() {"62,75,76,77,80,82,83,84,85,86,87,88,113,135,145", "31,37,56,57,58,66,77,78,132,135", "39,68,98,102,104,108,113,119,120,121,122,135,136,144,145", "27,37,40,45,97,141,142", "33,35,43,57,96,99,117,118,137", "27,38,46,47,51,59,60,61,63,64,74,95,97,144", "46,47,49,65,69,94,100,105,114,115,134,138,139", "29,36,42,45,48,53,60,63,67,71,90,101,119,120,121,122,123,126,127,128,130,137", "27,34,36,49,67,70,71,94,95,107"}
-                     factorValue = {{3, 11}, {3, 8}, {4, 15}, {2, 6}, {2, 6}, {3, 11}, {2, 9}, {6, 19}, {4, 10}}
-                     idea = ques
-                     cateA = factorValue
+                     cateA = {{3, 11}, {3, 8}, {4, 15}, {2, 6}, {2, 6}, {3, 11}, {2, 9}, {6, 19}, {4, 10}}
                   End If
                Else
                   If m_ClientInfo.sngAge < 12 Then
                      cate = 54
                      ques = New String() {"37,38,56,57,58,59,60,61,64,71,76,78,104,108,121,136,144,145", "39,68,98,102,108,113,120,121,135,136,144", "28,73,77,80,82,83,84,85,86,87,88,110,125", "35,44,66,99,100,103,109,117,118,124,133", "27,34,36,39,43,49,64,67,74,94,95,97,112,113", "78,93,96,106,126,129", "65,69,100,114,115,123", "29,33,40,42,45,47,48,49,51,53,59,63,67,74,101,107,119,126,127,128,130,137,142", "31,41,42,46,47,63,90"}
-                     factorValue = {{4, 14}, {3, 9}, {2, 9}, {1, 4}, {3, 11}, {2, 4}, {1, 3}, {6, 19}, {1, 4}}
-                     idea = ques
-                     cateA = factorValue
+                     cateA = {{4, 14}, {3, 9}, {2, 9}, {1, 4}, {3, 11}, {2, 4}, {1, 3}, {6, 19}, {1, 4}}
                   Else
                      cate = 55
                      ques = New String() {"35,38,40,43,55,56,57,58,59,60,61,71,73,76,78,104,109,133,145", "56,77,82,83,84,85,87,88", "43,55,66,73,103,113,117,118,129", "68,80,98,102,104,108,110,113,119,121,135,136,144", "27,34,36,37,39,43,51,64,74,91,95,97,113,116,131", "34,48,49,52,65,67,69,94,96,100,102,114,115,123,134,138", "29,33,42,45,48,53,59,60,63,90,101,107,119,120,121,122,123,126,127,128,130,137", "41,46,47,51,60,63,74,90,114,130,139"}
-                     factorValue = {{9, 18}, {2, 8}, {1, 4}, {4, 13}, {4, 12}, {4, 12}, {5, 18}, {1, 5}}
-                     idea = ques
-                     cateA = factorValue
+                     cateA = {{9, 18}, {2, 8}, {1, 4}, {4, 13}, {4, 12}, {4, 12}, {5, 18}, {1, 5}}
                   End If
                End If
 
-               For i = idea.GetLowerBound(0) To idea.GetUpperBound(0)
-                  iTmp = Split(idea(i), ",")
+               For i = ques.GetLowerBound(0) To ques.GetUpperBound(0)
+                  iTmp = Split(ques(i), ",")
                   For j = iTmp.GetLowerBound(0) To iTmp.GetUpperBound(0)
                      ' ques numbers are 1-based answer positions. Each item adds its answer code
                      ' minus 1.
