@@ -11,12 +11,12 @@ Partial Public Class clsFactorScore
     ''' codes, and rows 16-23 are left Nothing.
     ''' </summary>
     Public Function Get16PfFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA(,) As Single, ByRef vDoctorIdeaA() As String) As Boolean
-        Dim arrFactorItems(186) As Integer
+        Dim arrItemScore(186) As Integer
         Dim blnOK As Boolean = False
         Dim i As Integer, l As Integer, m As Integer
         Dim vAns() As String
         Dim vItemsA() As String, vKeysA() As String
-        Dim vFactorArray(,) As Integer, vFactor(,) As Integer
+        Dim vFactorArray(,) As Integer
         Dim n As Integer
         Dim tmpA() As String
         Dim z() As Integer
@@ -124,14 +124,14 @@ Partial Public Class clsFactorScore
                             ' The answer picks the column as answer - 1. A value other than 1-3,
                             ' or a non-number, throws and the Catch returns False. The outputs may
                             ' then be left partly filled.
-                            arrFactorItems(CInt(tmpA(n).Trim) - 1) = vFactorArray(i, CInt(vAns(CInt(tmpA(n).Trim) - 1)) - 1)
+                            arrItemScore(CInt(tmpA(n).Trim) - 1) = vFactorArray(i, CInt(vAns(CInt(tmpA(n).Trim) - 1)) - 1)
                         Next
                     Next
                     For i = vItemsA.GetLowerBound(0) To vItemsA.GetUpperBound(0)
                         tmpA = Split(vItemsA(i), ",")
                         For n = tmpA.GetLowerBound(0) To tmpA.GetUpperBound(0)
                             ' Items in no key group stay 0 and add nothing.
-                            vFactorA(i, 0) = vFactorA(i, 0) + arrFactorItems(CInt(tmpA(n)) - 1)
+                            vFactorA(i, 0) = vFactorA(i, 0) + arrItemScore(CInt(tmpA(n)) - 1)
                         Next
                     Next
                     ' Only strSex = "男" takes the first table set. Any other value, including

@@ -143,7 +143,7 @@ Partial Public Class clsFactorScore
     '******************************************************************************************
     Public Function GetHamaFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vAppraise As String, ByRef vDoctorIdea As String) As Boolean
         Dim ret As Boolean = False
-        Dim i, j, k As Integer
+        Dim i, j As Integer
 
         Dim MyFactorArr(,) As Integer = {{7, 8, 9, 10, 11, 12, 13}, {1, 2, 3, 4, 5, 6, 14}}
         Dim MySplit() As String
@@ -267,7 +267,7 @@ Partial Public Class clsFactorScore
 
     Public Function GetLsasFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vAppraise As String) As Boolean
         Dim ret As Boolean = False
-        Dim i, j, k As Integer
+        Dim i As Integer
 
         Dim MySplit() As String
 
@@ -339,7 +339,7 @@ Partial Public Class clsFactorScore
         ' reversed through the matching row of MyScoreArr, so answers must be 1 to 5.
         Dim MyFactorArr() As String = {"1,3,5,6,8,9,11,12", "2,4,7,10"}
         Dim MyScoreArr(,) As Integer = {{1, 2, 3, 4, 5}, {5, 4, 3, 2, 1}}
-        Dim MySplit(), MySplit2() As String
+        Dim MySplit(), MyItemArr() As String
 
         Dim MyCheckScoreArr() As Integer
         Dim MyCheckAppraiseStrArr() As String
@@ -351,9 +351,9 @@ Partial Public Class clsFactorScore
 
                 If MySplit.Length = 12 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)
-                        MySplit2 = VB.Split(MyFactorArr(i), ",")
-                        For j = MySplit2.GetLowerBound(0) To MySplit2.GetUpperBound(0)
-                            vFactor = vFactor + MyScoreArr(i, CInt(MySplit(CInt(MySplit2(j)) - 1)) - 1)
+                        MyItemArr = VB.Split(MyFactorArr(i), ",")
+                        For j = MyItemArr.GetLowerBound(0) To MyItemArr.GetUpperBound(0)
+                            vFactor = vFactor + MyScoreArr(i, CInt(MySplit(CInt(MyItemArr(j)) - 1)) - 1)
                         Next
                     Next
 
@@ -408,7 +408,7 @@ Partial Public Class clsFactorScore
         ' Rows match the rows of MyFactorArr and the column is the answer minus 1. An answer
         ' outside 1 to 3 throws, and the function returns False.
         Dim MyScoreArr(,) As Single = {{1, 0, 0}, {0, 0.5, 0}, {0, 0, 1}}
-        Dim MySplit(), MySplit2() As String
+        Dim MySplit(), MyItemArr() As String
 
         Dim MyCheckScoreArr(,) As Integer
 
@@ -425,9 +425,9 @@ Partial Public Class clsFactorScore
                 If MySplit.Length = 210 Then
                     For i = MyFactorArr.GetLowerBound(0) To MyFactorArr.GetUpperBound(0)
                         For j = MyFactorArr.GetLowerBound(1) To MyFactorArr.GetUpperBound(1)
-                            MySplit2 = VB.Split(MyFactorArr(i, j), ",")
-                            For k = MySplit2.GetLowerBound(0) To MySplit2.GetUpperBound(0)
-                                vFactorA(j) = vFactorA(j) + MyScoreArr(i, CInt(MySplit(CInt(MySplit2(k)) - 1)) - 1)
+                            MyItemArr = VB.Split(MyFactorArr(i, j), ",")
+                            For k = MyItemArr.GetLowerBound(0) To MyItemArr.GetUpperBound(0)
+                                vFactorA(j) = vFactorA(j) + MyScoreArr(i, CInt(MySplit(CInt(MyItemArr(k)) - 1)) - 1)
                             Next
                         Next
                     Next

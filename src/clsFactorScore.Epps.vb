@@ -13,7 +13,7 @@ Partial Public Class clsFactorScore
         Dim blnOK As Boolean = False
         Dim i As Integer, n As Integer
         Dim vAns() As String
-        Dim tmpA() As String
+        Dim vItemA() As String
         Dim vRowItemsA() As String, vColItemsA() As String
         Dim vMeanA() As Single, vSdA() As Single
 
@@ -71,21 +71,21 @@ Partial Public Class clsFactorScore
                 If vAns.Length = 225 Then
                     ' A non-numeric answer throws and the Catch returns False.
                     For i = 0 To 14
-                        tmpA = Split(vRowItemsA(i), ",")
-                        For n = tmpA.GetLowerBound(0) To tmpA.GetUpperBound(0)
-                            If CInt(vAns(CInt(tmpA(n)) - 1)) = 1 Then vFactorA(i, 0) = vFactorA(i, 0) + 1
+                        vItemA = Split(vRowItemsA(i), ",")
+                        For n = vItemA.GetLowerBound(0) To vItemA.GetUpperBound(0)
+                            If CInt(vAns(CInt(vItemA(n)) - 1)) = 1 Then vFactorA(i, 0) = vFactorA(i, 0) + 1
                         Next
-                        tmpA = Split(vColItemsA(i), ",")
-                        For n = tmpA.GetLowerBound(0) To tmpA.GetUpperBound(0)
-                            If CInt(vAns(CInt(tmpA(n)) - 1)) = 2 Then vFactorA(i, 0) = vFactorA(i, 0) + 1
+                        vItemA = Split(vColItemsA(i), ",")
+                        For n = vItemA.GetLowerBound(0) To vItemA.GetUpperBound(0)
+                            If CInt(vAns(CInt(vItemA(n)) - 1)) = 2 Then vFactorA(i, 0) = vFactorA(i, 0) + 1
                         Next
                     Next
 
                     ' Consistency: the number of repeated pairs answered alike.
                     Dim vPairA() As String = Split(vPairs, "|")
                     For i = vPairA.GetLowerBound(0) To vPairA.GetUpperBound(0)
-                        tmpA = Split(vPairA(i), ",")
-                        If CInt(vAns(CInt(tmpA(0)) - 1)) = CInt(vAns(CInt(tmpA(1)) - 1)) Then
+                        vItemA = Split(vPairA(i), ",")
+                        If CInt(vAns(CInt(vItemA(0)) - 1)) = CInt(vAns(CInt(vItemA(1)) - 1)) Then
                             vFactorA(15, 0) = vFactorA(15, 0) + 1
                         End If
                     Next

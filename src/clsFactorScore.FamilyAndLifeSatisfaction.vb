@@ -139,7 +139,7 @@ Partial Public Class clsFactorScore
 		'         按因子计分 fes
 		'===============================================================
 		
-		Dim bFalg As Boolean = False
+		Dim bFlag As Boolean = False
 		Try
 			Dim strFactorItem(,) As String = New String(,) {{"11,41,61", "2,22,52,72", "13,33,63", "4,54", "55,65", "16,36,46,76", "7,27,57,87", "18,38,88", "29,49,79", "10,20,60,70"}, {"1,21,31,51,71,81", "12,32,42,62,82", "3,23,43,53,73,83", "14,24,34,44,64,74,84", "5,15,25,35,45,75,85", "6,26,56,66,86", "17,37,47,67,77", "8,28,48,58,68,78", "9,19,39,59,69,89", "30,40,50,80,90"}}
 			'FES分为十个因子
@@ -185,12 +185,12 @@ Partial Public Class clsFactorScore
 						Next 'tempj
 					Next 'tempi
 					
-					bFalg = True
+					bFlag = True
 				End If
 			End If
-			If Not bFalg Then
+			If Not bFlag Then
 			End If
-			GetFesFactorScore = bFalg
+			GetFesFactorScore = bFlag
 		Catch ex As Exception
 			GetFesFactorScore = False
 		End Try
@@ -252,8 +252,8 @@ Partial Public Class clsFactorScore
 						Dim CMTable1(,) As Integer = New Integer(,) {{46, 8}, {37, 6}, {35, 6}, {35, 6}, {34, 6}, {37, 6}, {34, 4}, {37, 7}, {38, 6}, {38, 6}, {29, 5}, {39, 7}}
 						OlsonRateTable = CMTable1
 					Else '女2
-						Dim CMTable1(,) As Integer = New Integer(,) {{46, 8}, {37, 7}, {34, 6}, {34, 7}, {34, 6}, {38, 7}, {35, 4}, {38, 7}, {38, 6}, {39, 6}, {28, 6}, {40, 6}}
-						OlsonRateTable = CMTable1
+						Dim CMTable2(,) As Integer = New Integer(,) {{46, 8}, {37, 7}, {34, 6}, {34, 7}, {34, 6}, {38, 7}, {35, 4}, {38, 7}, {38, 6}, {39, 6}, {28, 6}, {40, 6}}
+						OlsonRateTable = CMTable2
 					End If
 					
 					'转换

@@ -24,8 +24,8 @@ Partial Public Class clsFactorScore
 		Dim m As Integer
 		Dim aAppraise(,) As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			ReDim vAppraiseA(4)
@@ -86,13 +86,13 @@ Partial Public Class clsFactorScore
 							End If
 						Next 
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetGhqFactorScore = aInit
+			GetGhqFactorScore = blnOk
 		Catch ex As Exception
 			' A non-numeric answer makes CInt throw, so it ends up here as False.
 			GetGhqFactorScore = False
@@ -115,13 +115,13 @@ Partial Public Class clsFactorScore
 		' Each value is the exclusive end of an answer section. Answers 0 to 8 go to section 2,
 		' answers 9 to 26 go to section 3, and so on. The last value, 195, is never reached, so j
 		' stops at 17 and the highest index is 19.
-		Dim LevelCutA() As Integer = {9, 27, 40, 63, 71, 78, 96, 107, 114, 123, 138, 144, 156, 162, 171, 177, 186, 195}
+		Dim SectionEndA() As Integer = {9, 27, 40, 63, 71, 78, 96, 107, 114, 123, 138, 144, 156, 162, 171, 177, 186, 195}
 		
 		Dim success As Boolean
 		Dim DataA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			ReDim vFactorA(19)
@@ -136,7 +136,7 @@ Partial Public Class clsFactorScore
 				If (DataA.Length = 195) Then
 					j = 0
 					For i = DataA.GetLowerBound(0) To DataA.GetUpperBound(0)
-						If i >= LevelCutA(j) Then j = j + 1
+						If i >= SectionEndA(j) Then j = j + 1
 						' Answer 1 scores 1 and answer 2 scores 0.
 						vFactorA(j + 2) = vFactorA(j + 2) + (2 - CInt(DataA(i)))
 					Next i
@@ -145,13 +145,13 @@ Partial Public Class clsFactorScore
 						vFactorA(0) = vFactorA(0) + vFactorA(i)
 					Next 
 					vFactorA(1) = vFactorA(14) + vFactorA(15) + vFactorA(16) + vFactorA(17) + vFactorA(18) + vFactorA(19)
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetCmiFactorScore = aInit
+			GetCmiFactorScore = blnOk
 		Catch ex As Exception
 			GetCmiFactorScore = False
 		End Try
@@ -175,8 +175,8 @@ Partial Public Class clsFactorScore
 		Dim LevelCutA() As Integer
 		Dim AppraiseA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			ReDim vFactorA(0, 1)
@@ -220,13 +220,13 @@ Partial Public Class clsFactorScore
 							Exit For
 						End If
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetSdsFactorScore = aInit
+			GetSdsFactorScore = blnOk
 		Catch ex As Exception
 			GetSdsFactorScore = False
 		End Try
@@ -252,8 +252,8 @@ Partial Public Class clsFactorScore
 		Dim LevelCutA() As Integer
 		Dim AppraiseA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			ReDim vFactorA(8)
@@ -286,13 +286,13 @@ Partial Public Class clsFactorScore
 							Exit For
 						End If
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetHamdFactorScore = aInit
+			GetHamdFactorScore = blnOk
 		Catch ex As Exception
 			GetHamdFactorScore = False
 		End Try
@@ -313,8 +313,8 @@ Partial Public Class clsFactorScore
 		Dim LevelCutA() As Integer
 		Dim AppraiseA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			vFactor = 0
@@ -339,13 +339,13 @@ Partial Public Class clsFactorScore
 							Exit For
 						End If
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetBdiFactorScore = aInit
+			GetBdiFactorScore = blnOk
 		Catch ex As Exception
 			GetBdiFactorScore = False
 		End Try
@@ -372,8 +372,8 @@ Partial Public Class clsFactorScore
 		Dim LevelCutA() As Integer
 		Dim AppraiseA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			vFactor = 0
@@ -400,13 +400,13 @@ Partial Public Class clsFactorScore
 							Exit For
 						End If
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetCesFactorScore = aInit
+			GetCesFactorScore = blnOk
 		Catch ex As Exception
 			GetCesFactorScore = False
 		End Try
@@ -434,8 +434,8 @@ Partial Public Class clsFactorScore
 		Dim LevelCutA() As Integer
 		Dim AppraiseA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			vFactor = 0
@@ -467,13 +467,13 @@ Partial Public Class clsFactorScore
 							Exit For
 						End If
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetNdiFactorScore = aInit
+			GetNdiFactorScore = blnOk
 		Catch ex As Exception
 			GetNdiFactorScore = False
 		End Try
@@ -500,8 +500,8 @@ Partial Public Class clsFactorScore
 		Dim LevelCutA() As Integer
 		Dim AppraiseA() As String
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			ReDim vFactorA(0, 1)
@@ -535,13 +535,13 @@ Partial Public Class clsFactorScore
 							Exit For
 						End If
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetSasFactorScore = aInit
+			GetSasFactorScore = blnOk
 		Catch ex As Exception
 			GetSasFactorScore = False
 		End Try

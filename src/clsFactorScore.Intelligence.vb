@@ -5,7 +5,7 @@ Partial Public Class clsFactorScore
 
     Public Function GetRwFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer) As Boolean
         '标准型瑞文推理测验（SPM），A、B、C、D、E 五组，每组12题
-        Dim tmpAnswer() As Integer = {4, 5, 1, 2, 6, 3, 6, 2, 1, 3, 4, 5, _
+        Dim arrKey() As Integer = {4, 5, 1, 2, 6, 3, 6, 2, 1, 3, 4, 5, _
                                       2, 6, 1, 2, 1, 3, 5, 6, 4, 3, 4, 5, _
                                       8, 2, 3, 8, 7, 4, 5, 1, 7, 6, 1, 2, _
                                       3, 4, 3, 7, 8, 6, 5, 4, 1, 2, 5, 6, _
@@ -42,7 +42,7 @@ Partial Public Class clsFactorScore
                 If arrAns.Length = 60 Then
 
                     For i = arrAns.GetLowerBound(0) To arrAns.GetUpperBound(0)
-                        If CInt(arrAns(i)) = tmpAnswer(i) Then
+                        If CInt(arrAns(i)) = arrKey(i) Then
                             vFactorA(0) = vFactorA(0) + 1
                             vFactorA(3 + i \ 12) = vFactorA(3 + i \ 12) + 1
                         End If
@@ -94,7 +94,7 @@ Partial Public Class clsFactorScore
     End Function
 
     Public Function GetRwgjFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactor As Integer) As Boolean
-        Dim tmpAnswer() As Integer = {5, 1, 7, 4, 3, 1, 6, 1, 8, 4, 5, 6, 2, 1, 2, 4, 6, 7, 3, 8, 8, 7, 6, 3, 7, 2, 7, 5, 6, 5, 4, 8, 5, 1, 3, 2}
+        Dim arrKey() As Integer = {5, 1, 7, 4, 3, 1, 6, 1, 8, 4, 5, 6, 2, 1, 2, 4, 6, 7, 3, 8, 8, 7, 6, 3, 7, 2, 7, 5, 6, 5, 4, 8, 5, 1, 3, 2}
         Dim blnOk As Boolean
         Dim i As Integer
         Dim arrAns() As String
@@ -112,7 +112,7 @@ Partial Public Class clsFactorScore
                     For i = arrAns.GetLowerBound(0) To arrAns.GetUpperBound(0)
                         ' A non-numeric answer throws here, and the function returns False with
                         ' vFactor holding the count reached so far.
-                        If CInt(arrAns(i)) = tmpAnswer(i) Then
+                        If CInt(arrAns(i)) = arrKey(i) Then
                             vFactor = vFactor + 1
                         End If
                     Next i
@@ -132,15 +132,14 @@ Partial Public Class clsFactorScore
     End Function
 
     Public Function GetGroupFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactor As Integer, ByRef vAppraise As String) As Boolean
-        Dim arrTemp() As String
-        Dim tmpAnswer As String
-        Dim tmpArray() As String
+        Dim strKey As String
+        Dim arrKey() As String
         Dim blnOk As Boolean
         Dim i As Integer
         Dim arrAns() As String
 
-        tmpAnswer = "c,e,a,c,c,e,d,e,b,a,g,c,d,c,d,c,c,c,c,d,e,d,b,c,e,a,d,c,d,c,b,d,d,d,c,c,e,e,b,c,d,c,d,a,d,b,d,b,e,b,a,d,d,b,c,b,c,a,e,c"
-        tmpArray = Split(tmpAnswer, ",")
+        strKey = "c,e,a,c,c,e,d,e,b,a,g,c,d,c,d,c,c,c,c,d,e,d,b,c,e,a,d,c,d,c,b,d,d,d,c,c,e,e,b,c,d,c,d,a,d,b,d,b,e,b,a,d,d,b,c,b,c,a,e,c"
+        arrKey = Split(strKey, ",")
 
         blnOk = False
         Try
@@ -154,7 +153,7 @@ Partial Public Class clsFactorScore
                     For i = arrAns.GetLowerBound(0) To arrAns.GetUpperBound(0)
                         ' Plain string equality, so an answer must match the key exactly,
                         ' including case.
-                        If arrAns(i) = tmpArray(i) Then
+                        If arrAns(i) = arrKey(i) Then
                             vFactor = vFactor + 1
                         End If
                     Next i

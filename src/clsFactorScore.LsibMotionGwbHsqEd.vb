@@ -21,8 +21,8 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If SplitClientInfo(vInfo) Then
-                Dim arrTmp As String() = Split(vAnswer, g_AnswerSplitChar)
-                If arrTmp.Length = 12 Then
+                Dim arrAnswer As String() = Split(vAnswer, g_AnswerSplitChar)
+                If arrAnswer.Length = 12 Then
                     For i As Integer = arrFactor.GetLowerBound(0) To arrFactor.GetUpperBound(0)
                         Dim tmpArrCur() As String = Split(arrFactor(i), ",")
                         For j As Integer = tmpArrCur.GetLowerBound(0) To tmpArrCur.GetUpperBound(0)
@@ -31,7 +31,7 @@ Partial Public Class clsFactorScore
                             ' the method returns False. Item 1 scores 1 and item 6 scores 2, only
                             ' for answer 1. The other ten items score 2, 1 or 0, so the total runs
                             ' from 0 to 23.
-                            vFactor += tmpFactorResult(i, CInt(arrTmp(CInt(tmpArrCur(j)) - 1)) - 1)
+                            vFactor += tmpFactorResult(i, CInt(arrAnswer(CInt(tmpArrCur(j)) - 1)) - 1)
                         Next
                     Next
                     ' Thresholds must stay descending because the first one met wins: 13 or more
@@ -64,10 +64,10 @@ Partial Public Class clsFactorScore
     ''' </summary>
     Public Function GetMotionFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vDoctorIdea As String) As Boolean
         Dim bGetMotionFactorScoreResult As Boolean = False
-        Dim arrTmpScore(1, 4) As Integer
+        Dim arrItemNo(1, 4) As Integer
         ' Row 0 holds the odd item numbers and row 1 the even ones, both 1-based.
-        arrTmpScore(0, 0) = 1 : arrTmpScore(0, 1) = 3 : arrTmpScore(0, 2) = 5 : arrTmpScore(0, 3) = 7 : arrTmpScore(0, 4) = 9
-        arrTmpScore(1, 0) = 2 : arrTmpScore(1, 1) = 4 : arrTmpScore(1, 2) = 6 : arrTmpScore(1, 3) = 8 : arrTmpScore(1, 4) = 10
+        arrItemNo(0, 0) = 1 : arrItemNo(0, 1) = 3 : arrItemNo(0, 2) = 5 : arrItemNo(0, 3) = 7 : arrItemNo(0, 4) = 9
+        arrItemNo(1, 0) = 2 : arrItemNo(1, 1) = 4 : arrItemNo(1, 2) = 6 : arrItemNo(1, 3) = 8 : arrItemNo(1, 4) = 10
         Try
             ' Reset before anything else, so a False return from a rejected client or a wrong
             ' answer count still hands back three zeros.
@@ -78,11 +78,11 @@ Partial Public Class clsFactorScore
             If SplitClientInfo(vInfo) Then
                 Dim arrAnswer As String() = Split(vAnswer, g_AnswerSplitChar)
                 If arrAnswer.Length = 10 Then
-                    For i As Integer = arrTmpScore.GetLowerBound(0) To arrTmpScore.GetUpperBound(0)
-                        For j As Integer = arrTmpScore.GetLowerBound(1) To arrTmpScore.GetUpperBound(1)
+                    For i As Integer = arrItemNo.GetLowerBound(0) To arrItemNo.GetUpperBound(0)
+                        For j As Integer = arrItemNo.GetLowerBound(1) To arrItemNo.GetUpperBound(1)
                             ' Each item adds 2 minus its answer, so answer 1 gives 1 and answer 2
                             ' gives 0.
-                            vFactorA(i) += (2 - CInt(arrAnswer(arrTmpScore(i, j) - 1)))
+                            vFactorA(i) += (2 - CInt(arrAnswer(arrItemNo(i, j) - 1)))
                         Next
                     Next
 
@@ -141,12 +141,12 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If SplitClientInfo(vInfo) Then
-                Dim arrTmp As String() = Split(vAnswer, g_AnswerSplitChar)
-                If arrTmp.Length = 33 Then
+                Dim arrAnswer As String() = Split(vAnswer, g_AnswerSplitChar)
+                If arrAnswer.Length = 33 Then
                     For i As Integer = arrFactor.GetLowerBound(0) To arrFactor.GetUpperBound(0)
                         Dim tmpArrCur() As String = Split(arrFactor(i), ",")
                         For j As Integer = tmpArrCur.GetLowerBound(0) To tmpArrCur.GetUpperBound(0)
-                            vFactor += tmpFactorResult(i, CInt(arrTmp(CInt(tmpArrCur(j)) - 1)) - 1)
+                            vFactor += tmpFactorResult(i, CInt(arrAnswer(CInt(tmpArrCur(j)) - 1)) - 1)
                         Next
                     Next
                     ' Descending, and the first match wins: 102 or more gives "75.1.1", and 87 to
@@ -383,10 +383,10 @@ Partial Public Class clsFactorScore
                             vFactorA(i, 1) = CInt(((vFactorA(i, 0) - arrFactorNum05(0, i)) / arrFactorNum05(1, i)) * 100)
                         End If
                     Next
-                    Dim arrApperaise() As String = {"比一年前好多了", "比一年前好一些", "和一年前差不多", "比一年前差一些", "比一年前差多了", "没有回答"}
+                    Dim arrAppraise() As String = {"比一年前好多了", "比一年前好一些", "和一年前差不多", "比一年前差一些", "比一年前差多了", "没有回答"}
                     ' Field 1 picks the text, and any answer above 6 is clamped to the last entry.
                     Dim arrIndex As Integer = CInt(IIf(CInt(arrOther(1)) > 6, 6, CInt(arrOther(1))))
-                    vAppraise = arrApperaise(arrIndex - 1)
+                    vAppraise = arrAppraise(arrIndex - 1)
                     bGetHsqFactorScoreResult = True '计算成功
                 End If
             End If
@@ -408,12 +408,12 @@ Partial Public Class clsFactorScore
         Try
             vFactor = 0
             If SplitClientInfo(vInfo) Then
-                Dim arrTmp As String() = Split(vAnswer, g_AnswerSplitChar)
-                If arrTmp.Length = 5 Then
-                    For i = arrTmp.GetLowerBound(0) To arrTmp.GetUpperBound(0)
+                Dim arrAnswer As String() = Split(vAnswer, g_AnswerSplitChar)
+                If arrAnswer.Length = 5 Then
+                    For i = arrAnswer.GetLowerBound(0) To arrAnswer.GetUpperBound(0)
                         ' Each answer counts one less than its value, so five answers of 3 give
                         ' 10.
-                        vFactor += CInt(arrTmp(i)) - 1
+                        vFactor += CInt(arrAnswer(i)) - 1
                     Next
                     ' Ascending, because the first threshold not exceeded wins. Up to 7 is severe,
                     ' 8 to 11 moderate, 12 to 21 mild, and above 21 no ED; a total of 10 reads as

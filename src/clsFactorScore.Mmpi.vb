@@ -14,7 +14,7 @@ Partial Public Class clsFactorScore
     Public Function GetMmpiFactorScore(ByRef vType As Integer, ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA(,) As Single, ByRef vAppraiseA() As String, ByRef vDoctorIdeaA() As String) As Boolean
         Dim bOK As Boolean = False
         Dim answerA() As String
-        Dim tmpA() As String
+        Dim itemA() As String
         Dim i As Integer, j As Integer, k As Integer
         ' Item numbers per scale, row i for vFactorA row i + 1. Column 0 scores a true answer,
         ' column 1 a false one.
@@ -91,25 +91,25 @@ Partial Public Class clsFactorScore
                     For i = keyA.GetLowerBound(0) To keyA.GetUpperBound(0)
                         For k = 0 To 1
                             If keyA(i, k).Length > 0 Then
-                                tmpA = Split(keyA(i, k), ",")
-                                For j = tmpA.GetLowerBound(0) To tmpA.GetUpperBound(0)
-                                    If answerA(CInt(tmpA(j)) - 1) = CStr(k + 1) Then vFactorA(i + 1, 0) += 1
+                                itemA = Split(keyA(i, k), ",")
+                                For j = itemA.GetLowerBound(0) To itemA.GetUpperBound(0)
+                                    If answerA(CInt(itemA(j)) - 1) = CStr(k + 1) Then vFactorA(i + 1, 0) += 1
                                 Next
                             End If
                         Next
                     Next
 
                     Dim sexID As Integer = IIf(Me.m_ClientInfo.strSex = "男", 0, 2)
-                    Dim scoreK As Single
+                    Dim correctedScore As Single
                     For i = 1 To 18
                         ' The K part is rounded half up to a whole number: K 13 adds 7 to Hs.
-                        scoreK = vFactorA(i, 0) + Int(kPartA(i - 1) * vFactorA(3, 0) + 0.5)
+                        correctedScore = vFactorA(i, 0) + Int(kPartA(i - 1) * vFactorA(3, 0) + 0.5)
                         If i = 8 And sexID = 2 Then
                             ' Women's Mf T score runs the other way, so a high T marks interests
                             ' untypical of one's sex for both sexes.
-                            vFactorA(i, 1) = Math.Round(50 + 10 * (normA(i - 1, sexID) - scoreK) / normA(i - 1, sexID + 1), 2)
+                            vFactorA(i, 1) = Math.Round(50 + 10 * (normA(i - 1, sexID) - correctedScore) / normA(i - 1, sexID + 1), 2)
                         Else
-                            vFactorA(i, 1) = Math.Round(50 + 10 * (scoreK - normA(i - 1, sexID)) / normA(i - 1, sexID + 1), 2)
+                            vFactorA(i, 1) = Math.Round(50 + 10 * (correctedScore - normA(i - 1, sexID)) / normA(i - 1, sexID + 1), 2)
                         End If
 
                         ' T below 40 takes band 1, below 60 band 2, below 70 band 3, else band 4.

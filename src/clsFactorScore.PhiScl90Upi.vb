@@ -113,7 +113,7 @@ Partial Public Class clsFactorScore
                 '套入常模计算
                 If Me.m_ClientInfo.strSex = "男" Then
                     Dim aryTemp1(,) As Single
-                    ReDim aryTemp1(1, 9)
+                    ReDim aryTemp1(1, cFactorNumber - 1)
 
                     aryTemp1(0, 0) = 6.56
                     aryTemp1(0, 1) = 8.9
@@ -140,7 +140,7 @@ Partial Public Class clsFactorScore
                     MeansA = aryTemp1
                 Else
                     Dim aryTemp1(,) As Single
-                    ReDim aryTemp1(1, 9)
+                    ReDim aryTemp1(1, cFactorNumber - 1)
 
                     aryTemp1(0, 0) = 7.37
                     aryTemp1(0, 1) = 9.83
@@ -187,7 +187,7 @@ Partial Public Class clsFactorScore
 
                 '职业意见处理
                 Dim aracRating(,) As String
-                ReDim aracRating(9, 4)
+                ReDim aracRating(cFactorNumber - 1, 4)
 
                 aracRating(0, 0) = 81
                 aracRating(0, 1) = 71
@@ -398,7 +398,7 @@ Partial Public Class clsFactorScore
                 ' Leaving here returns False.
                 If AnswerA.Length <> 90 Then Exit Function
 
-                Dim ArrayA() As String
+                Dim ExponentA() As String
 
                 Dim exponent(9) As String
 
@@ -414,16 +414,16 @@ Partial Public Class clsFactorScore
                 exponent(9) = "19,44,59,60,64,66,89"
 
                 For m = exponent.GetLowerBound(0) To exponent.GetUpperBound(0)
-                    ArrayA = Split(exponent(m), ",")
-                    For n = ArrayA.GetLowerBound(0) To ArrayA.GetUpperBound(0)
+                    ExponentA = Split(exponent(m), ",")
+                    For n = ExponentA.GetLowerBound(0) To ExponentA.GetUpperBound(0)
                         ' Factor sums go to rows 5 to 14, and rows 0 to 4 hold the summary
                         ' indices. Row 2 counts the items answered 1 across all lists, which
                         ' together hold 90 entries.
-                        vFactorA(m + 5, 0) = vFactorA(m + 5, 0) + CInt(AnswerA(CInt(ArrayA(n)) - 1))
-                        If CInt(AnswerA(CInt(ArrayA(n)) - 1)) = 1 Then vFactorA(2, 0) = vFactorA(2, 0) + 1
+                        vFactorA(m + 5, 0) = vFactorA(m + 5, 0) + CInt(AnswerA(CInt(ExponentA(n)) - 1))
+                        If CInt(AnswerA(CInt(ExponentA(n)) - 1)) = 1 Then vFactorA(2, 0) = vFactorA(2, 0) + 1
                     Next n
                     ' The rating bands below test this factor mean, rounded to two places.
-                    vFactorA(m + 5, 1) = CSng(Math.Round(vFactorA(m + 5, 0) / (ArrayA.GetUpperBound(0) + 1), 2))
+                    vFactorA(m + 5, 1) = CSng(Math.Round(vFactorA(m + 5, 0) / (ExponentA.GetUpperBound(0) + 1), 2))
                     vFactorA(0, 0) = vFactorA(0, 0) + vFactorA(m + 5, 0)
                 Next m
 
@@ -507,23 +507,23 @@ Partial Public Class clsFactorScore
 
             '前二十五题
             If SplitClientInfo(vInfo) Then
-                Dim TmpA() As String
-                TmpA = Split(AnswerA(0), g_AnswerSplitChar)
-                If TmpA.Length <> 63 Then Exit Function
+                Dim ItemAnswerA() As String
+                ItemAnswerA = Split(AnswerA(0), g_AnswerSplitChar)
+                If ItemAnswerA.Length <> 63 Then Exit Function
 
                 '判断是否为第一类结果
-                For m = TmpA.GetLowerBound(0) To TmpA.GetUpperBound(0)
+                For m = ItemAnswerA.GetLowerBound(0) To ItemAnswerA.GetUpperBound(0)
                     Select Case m + 1
                         ' An answer of 2 counts as yes. Items 5, 20, 35 and 50 count toward
                         ' nothing, so the factor ranges from 0 to 56.
                         Case 5, 20, 35, 50
                             '不计入因子分数
                         Case 61, 62, 63  '辅助问题在最后经过单独处理
-                            If CInt(TmpA(m)) = 2 Then
+                            If CInt(ItemAnswerA(m)) = 2 Then
                                 SensitiveProblem = SensitiveProblem + 1
                             End If
                         Case Else
-                            If CInt(TmpA(m)) = 2 Then
+                            If CInt(ItemAnswerA(m)) = 2 Then
                                 vFactor = vFactor + 1
                             End If
                     End Select
@@ -552,14 +552,14 @@ Partial Public Class clsFactorScore
                 End If
 
                 ' VB Or does not short-circuit, so every item here is converted even after a
-                ' match, and one non-numeric item fails the call. TmpA(24) is item 25. The first
+                ' match, and one non-numeric item fails the call. ItemAnswerA(24) is item 25. The first
                 ' class is tested before the second.
-                If vFactor >= 25 Or CInt(TmpA(24)) = 2 Or SensitiveProblem >= 2 Or _
+                If vFactor >= 25 Or CInt(ItemAnswerA(24)) = 2 Or SensitiveProblem >= 2 Or _
                     Flag = True Or AnswerA(2).Length > 0 Then
                     vAppraiseA(0) = "第一类结果：有明显的心理问题,请尽快到咨询机构面谈！"
 
                 ElseIf vFactor >= 20 Or SensitiveProblem >= 1 Or _
-                    CInt(TmpA(7)) = 2 Or CInt(TmpA(15)) = 2 Or CInt(TmpA(25)) = 2 Then
+                    CInt(ItemAnswerA(7)) = 2 Or CInt(ItemAnswerA(15)) = 2 Or CInt(ItemAnswerA(25)) = 2 Then
                     vAppraiseA(0) = "第二类结果：可能有心理问题,应该引起关注！"
 
                 Else
@@ -580,7 +580,7 @@ Partial Public Class clsFactorScore
                     "辅助题第三题做肯定回答：至今为止，曾经接受过心理卫生的咨询和治疗。"}
 
                 For m = OtherChoseA.GetLowerBound(0) To OtherChoseA.GetUpperBound(0)
-                    If CInt(TmpA(OtherChoseA(m) - 1)) = 2 Then
+                    If CInt(ItemAnswerA(OtherChoseA(m) - 1)) = 2 Then
                         vAppraiseA(m + 1) = AnswerOtherA(m)
                     End If
                 Next

@@ -43,7 +43,7 @@ Partial Public Class clsFactorScore
                     End If
 
                     Dim timesA() As String
-                    Dim feedBack2 As Single
+                    Dim sleepHours As Single
                     Dim tmpTimes() As Single
                     ReDim tmpTimes(2)
                     For i As Integer = 1 To 3
@@ -56,14 +56,14 @@ Partial Public Class clsFactorScore
                             tmpTimes(i - 1) = timesA(0)
                         End If
                     Next
-                    feedBack2 = tmpTimes(2)
-                    If feedBack2 >= 7 Then
+                    sleepHours = tmpTimes(2)
+                    If sleepHours >= 7 Then
                         vFactorA(2, 0) = 0
-                    ElseIf feedBack2 >= 6 Then
+                    ElseIf sleepHours >= 6 Then
                         vFactorA(2, 0) = 1
-                    ElseIf feedBack2 >= 5 Then
+                    ElseIf sleepHours >= 5 Then
                         vFactorA(2, 0) = 2
-                    ElseIf feedBack2 < 5 Then
+                    ElseIf sleepHours < 5 Then
                         vFactorA(2, 0) = 3
                     End If
                     vFactorA(2, 1) = vFactorA(2, 0)
@@ -71,13 +71,13 @@ Partial Public Class clsFactorScore
                     ' Ratio of the third time to the hours from the first time to the second, over
                     ' midnight when the first is not earlier. Example: 23:00, 7:00 and 6:30 give
                     ' 6.5 / 8 = 0.81, which meets 0.75 and scores 1; 0:30 and 7:00 span 6.5 hours.
-                    Dim id34 As Single = Math.Round(tmpTimes(2) / (IIf(tmpTimes(0) >= tmpTimes(1), 24, 0) - tmpTimes(0) + tmpTimes(1)), 2)
-                    Dim prtDesc2ValueA() As Single = {0.85, 0.75, 0.65}
+                    Dim sleepEfficiency As Single = Math.Round(tmpTimes(2) / (IIf(tmpTimes(0) >= tmpTimes(1), 24, 0) - tmpTimes(0) + tmpTimes(1)), 2)
+                    Dim efficiencyBoundA() As Single = {0.85, 0.75, 0.65}
                     vFactorA(3, 0) = 3
                     ' Bounds are tried from the highest down, so the first one met gives the
                     ' score. Below 0.65 the score stays 3.
-                    For i As Integer = prtDesc2ValueA.GetLowerBound(0) To prtDesc2ValueA.GetUpperBound(0)
-                        If id34 >= prtDesc2ValueA(i) Then
+                    For i As Integer = efficiencyBoundA.GetLowerBound(0) To efficiencyBoundA.GetUpperBound(0)
+                        If sleepEfficiency >= efficiencyBoundA(i) Then
                             vFactorA(3, 0) = i
                             Exit For
                         End If
@@ -91,8 +91,8 @@ Partial Public Class clsFactorScore
 
                     ' Divides the nine-item sum by 9, rounding up: 0 gives 0, 1 to 9 give 1, 10 to
                     ' 18 give 2, 19 to 27 give 3.
-                    Dim row11 As Integer = vFactorA(4, 0) Mod 9
-                    vFactorA(4, 1) = IIf(row11 > 0, vFactorA(4, 0) \ 9 + 1, vFactorA(4, 0) \ 9)
+                    Dim remainder As Integer = vFactorA(4, 0) Mod 9
+                    vFactorA(4, 1) = IIf(remainder > 0, vFactorA(4, 0) \ 9 + 1, vFactorA(4, 0) \ 9)
 
                     vFactorA(5, 0) = CInt(answerA(15)) - 1
                     vFactorA(5, 1) = vFactorA(5, 0)
@@ -196,11 +196,11 @@ Partial Public Class clsFactorScore
                     Next
                     '查x1,x2
                     Dim x1x2A(,) As Single = {{37.1, 10.9}, {36.1, 10.1}}
-                    Dim idxID As Integer = IIf(Me.m_ClientInfo.strSex = "男", 0, 1)
+                    Dim idxSex As Integer = IIf(Me.m_ClientInfo.strSex = "男", 0, 1)
                     ' T-score form, 50 + (raw - first) * 10 / second. Row 0 is used when strSex is
                     ' "男", and row 1 for any other value. Example: row 0 with raw 48 gives 60,
                     ' which falls in the third interval and yields 61.1.3.
-                    vFactorA(0, 1) = Math.Round(50 + (vFactorA(0, 0) - x1x2A(idxID, 0)) * 10 / x1x2A(idxID, 1), 2)
+                    vFactorA(0, 1) = Math.Round(50 + (vFactorA(0, 0) - x1x2A(idxSex, 0)) * 10 / x1x2A(idxSex, 1), 2)
                     Dim intervalA() As Integer = {46, 57, 68}
                     ' Above 68, the default fourth level stands.
                     vDoctorIdea = "61.1.4"
@@ -327,7 +327,7 @@ Partial Public Class clsFactorScore
                                    "掩饰因子"}
 
         Dim answerA() As String
-        Dim facDescA() As String
+        Dim facItemA() As String
         Dim factor(factorDescA.GetUpperBound(0), 1) As Single
         ' Number of consecutive factors, in factorA order, that feed each of the four dimensions:
         ' 8, 3, 13 and 1. These must add up to the 25 factors, or idx2 runs past 3 and the call
@@ -361,15 +361,15 @@ Partial Public Class clsFactorScore
                             idx1 = 0
                         End If
 
-                        facDescA = Split(factorA(i), ",")
-                        For j As Integer = facDescA.GetLowerBound(0) To facDescA.GetUpperBound(0)
-                            factor(i, 0) += CInt(answerA(CInt(facDescA(j)) - 1))
+                        facItemA = Split(factorA(i), ",")
+                        For j As Integer = facItemA.GetLowerBound(0) To facItemA.GetUpperBound(0)
+                            factor(i, 0) += CInt(answerA(CInt(facItemA(j)) - 1))
                         Next
                         vFactorA(idx2, 0) += factor(i, 0)
                         idx1 += 1
                         ' Mean per item, rounded to 2 places. Factors whose mean exceeds 7 are
                         ' listed, joined by "，", and the trailing separator is cut off below.
-                        factor(i, 1) = Math.Round(factor(i, 0) / (facDescA.GetUpperBound(0) + 1), 2)
+                        factor(i, 1) = Math.Round(factor(i, 0) / (facItemA.GetUpperBound(0) + 1), 2)
                         If factor(i, 1) > 7 Then
                             vAppraise = vAppraise & factorDescA(i) & "，"
                         End If

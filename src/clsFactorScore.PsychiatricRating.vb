@@ -11,11 +11,11 @@ Partial Public Class clsFactorScore
     Public Function GetEsliFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vDoctorIdeaA() As String) As Boolean
 
         Dim flag As Boolean
-        Dim i, j, tag As Integer
+        Dim i, j, factorIndex As Integer
         Dim AnswerA() As String
         ' These are the 1-based last item of each subscale: items 1-8, 9-15, 16-23 and 24-30.
-        Dim validateA() As Integer = {8, 15, 23, 30}
-        tag = 0
+        Dim lastItemA() As Integer = {8, 15, 23, 30}
+        factorIndex = 0
 
         Try
 
@@ -36,10 +36,10 @@ Partial Public Class clsFactorScore
                     For i = AnswerA.GetLowerBound(0) To AnswerA.GetUpperBound(0)
                         ' Each answer is stored 1-based, so subtracting 1 gives a 0-based item
                         ' score.
-                        vFactorA(tag) += CInt(AnswerA(i)) - 1
+                        vFactorA(factorIndex) += CInt(AnswerA(i)) - 1
                         ' The subscale index moves on after the item that closes it. At index 29
                         ' it reaches 4, but the loop ends before that index is used.
-                        If i >= validateA(tag) - 1 Then tag += 1
+                        If i >= lastItemA(factorIndex) - 1 Then factorIndex += 1
                     Next
 
                     ' A score below the first limit in a row gives ".1", below the second ".2",
@@ -118,14 +118,14 @@ Partial Public Class clsFactorScore
                     vFactorA(2) = vFactorA(0) + vFactorA(1)
 
                     '在此对焦虑抑郁进行等级评定
-                    Dim appraiseA() As Integer = {8, 10}
+                    Dim levelA() As Integer = {8, 10}
                     Dim appraiselevelA(,) As String = {{"无焦虑症状", "焦虑症状可疑", "有焦虑症状"}, {"无抑郁症状", "抑郁症状可疑", "有抑郁症状"}}
                     For i = appraiselevelA.GetLowerBound(0) To appraiselevelA.GetUpperBound(0)
                         vAppraiseA(i) = appraiselevelA(i, appraiselevelA.GetUpperBound(1))
-                        For j = appraiseA.GetLowerBound(0) To appraiseA.GetUpperBound(0)
+                        For j = levelA.GetLowerBound(0) To levelA.GetUpperBound(0)
                             ' A score of 8 or less gets the first label, 9..10 the second, and 11
                             ' or more keeps the last.
-                            If vFactorA(i) <= appraiseA(j) Then
+                            If vFactorA(i) <= levelA(j) Then
                                 vAppraiseA(i) = appraiselevelA(i, j)
                                 Exit For
                             End If
@@ -154,7 +154,7 @@ Partial Public Class clsFactorScore
 
         Dim flag As Boolean
         Dim i, j As Integer
-        Dim AnswerA(), factorA(), tempA() As String
+        Dim AnswerA(), factorA() As String
         ' The item numbers are 1-based, and the two lists share some items, so an item can count
         ' toward both subscales.
         Dim AnswerMapA() As String = {"1,3,5,6,13,16,19,28,29,30,31,33,36,37,38,40,45,50,54,55,57", _
@@ -209,9 +209,9 @@ Partial Public Class clsFactorScore
     ''' </summary>
     Public Function GetBprsFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA(,) As Single, ByRef vAppraiseA() As String) As Boolean
 
-        Dim flag, flag1 As Boolean
-        Dim i, j, n As Integer
-        Dim AnswerA(), factorA(), tempA() As String
+        Dim flag As Boolean
+        Dim i, j As Integer
+        Dim AnswerA(), factorA() As String
         '以下的18个问题分为5个因子
         Dim AnswerMapA() As String = {"1,2,5,9", "3,13,16,18", "4,8,12,15", "6,7,17", "10,11,14"}
         Dim levelA() As Integer
@@ -295,7 +295,7 @@ Partial Public Class clsFactorScore
     Public Function GetBrmsFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vAppraise As String, ByRef vDoctorIdea As String) As Boolean
 
         Dim flag As Boolean
-        Dim i, j As Integer
+        Dim i As Integer
         Dim AnswerA() As String
 
         Try
@@ -321,14 +321,14 @@ Partial Public Class clsFactorScore
                     ' A total of 5 or less gives label 0 and "35.1.1", up to 10 gives label 1, and
                     ' up to 22 gives label 2. Above 22, the defaults set just before the loop are
                     ' kept.
-                    Dim validateA() As Integer = {5, 10, 22}
+                    Dim levelA() As Integer = {5, 10, 22}
                     Dim appraiseA() As String = {"无明显躁狂症状", "有躁狂症状", "有一定严重程度的躁狂症状", "有严重的躁狂症状"}
 
                     vAppraise = appraiseA(appraiseA.GetUpperBound(0))
                     vDoctorIdea = "35.1.4"
 
-                    For i = validateA.GetLowerBound(0) To validateA.GetUpperBound(0)
-                        If vFactorA(0) <= validateA(i) Then
+                    For i = levelA.GetLowerBound(0) To levelA.GetUpperBound(0)
+                        If vFactorA(0) <= levelA(i) Then
                             vAppraise = appraiseA(i)
                             vDoctorIdea = "35.1." & (i + 1).ToString
                             Exit For
@@ -354,12 +354,12 @@ Partial Public Class clsFactorScore
     Public Function GetSansFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vAppraise As String, ByRef vDoctorIdea As String) As Boolean
 
         Dim flag As Boolean
-        Dim i, j As Integer
-        Dim AnswerA(), appraiseA(), qA() As String
+        Dim i As Integer
+        Dim AnswerA(), appraiseA() As String
         Dim appraiseLevelA() As Integer
         ' These are the 1-based items stored one by one in vFactorA(2) to vFactorA(6), in this
         ' order, which must match appraiseA. They also count in the total.
-        Dim validateA() As Integer = {7, 12, 16, 21, 24}
+        Dim itemA() As Integer = {7, 12, 16, 21, 24}
 
         Try
 
@@ -379,8 +379,8 @@ Partial Public Class clsFactorScore
                         vFactorA(0) += CInt(AnswerA(i)) - 1
                     Next
 
-                    For i = validateA.GetLowerBound(0) To validateA.GetUpperBound(0)
-                        vFactorA(1) += CInt(AnswerA(validateA(i) - 1)) - 1
+                    For i = itemA.GetLowerBound(0) To itemA.GetUpperBound(0)
+                        vFactorA(1) += CInt(AnswerA(itemA(i) - 1)) - 1
                     Next
 
                     vFactorA(2) = CInt(AnswerA(6)) - 1
@@ -432,11 +432,11 @@ Partial Public Class clsFactorScore
     Public Function GetSapsFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vAppraise As String, ByRef vDoctorIdea As String) As Boolean
 
         Dim flag As Boolean
-        Dim i, j As Integer
-        Dim AnswerA(), appraiseA(), qA() As String
+        Dim i As Integer
+        Dim AnswerA(), appraiseA() As String
         Dim appraiseLevelA() As Integer
         ' The item order must match appraiseA and vFactorA(2) to vFactorA(5).
-        Dim validateA() As Integer = {7, 20, 25, 34}
+        Dim itemA() As Integer = {7, 20, 25, 34}
 
         Try
 
@@ -456,8 +456,8 @@ Partial Public Class clsFactorScore
                         vFactorA(0) += CInt(AnswerA(i)) - 1
                     Next
 
-                    For i = validateA.GetLowerBound(0) To validateA.GetUpperBound(0)
-                        vFactorA(1) += CInt(AnswerA(validateA(i) - 1)) - 1
+                    For i = itemA.GetLowerBound(0) To itemA.GetUpperBound(0)
+                        vFactorA(1) += CInt(AnswerA(itemA(i) - 1)) - 1
                     Next
 
                     vFactorA(2) = CInt(AnswerA(6)) - 1

@@ -38,8 +38,8 @@ Partial Public Class clsFactorScore
 		Dim Clear As Boolean
 		Dim Band As Integer
 		
-		Dim aInit As Boolean
-		aInit = False
+		Dim blnOk As Boolean
+		blnOk = False
 		
 		Try
 			ReDim vFactorA(3)
@@ -107,13 +107,13 @@ Partial Public Class clsFactorScore
 						End Select
 						vDoctorIdeaA(i) = "10." & (i + 1).ToString & "." & Band.ToString
 					Next 
-					aInit = True
+					blnOk = True
 				End If
 			End If
-			If Not aInit Then
+			If Not blnOk Then
 			End If
 			
-			GetQizhiFactorScore = aInit
+			GetQizhiFactorScore = blnOk
 		Catch ex As Exception
 			GetQizhiFactorScore = False
 		End Try

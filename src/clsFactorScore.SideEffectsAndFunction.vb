@@ -17,7 +17,7 @@ Partial Public Class clsFactorScore
 		' and 28-33. Questions past 33 are in no group, and row 6 sums rows 0 to 5.
 		Dim tAskNumberA() As Integer = {0, 7, 10, 14, 22, 27, 33, 36}
 		Dim tAnswer() As String
-		Dim tSplitInfo() As String
+		Dim tSplitAnswer() As String
 		Dim tJ As Integer
 		Dim tK As Integer
 		Dim tAppraise1() As String
@@ -40,12 +40,12 @@ Partial Public Class clsFactorScore
 			tAnswer = Split(vAnswer, g_AnswerSpecialSplitChar)
 			If SplitClientInfo(vInfo) Then
 				'//计算
-				tSplitInfo = Split(tAnswer(0), g_AnswerSplitChar)
+				tSplitAnswer = Split(tAnswer(0), g_AnswerSplitChar)
 				' Each of the 36 questions sends two codes, raw then converted, so 72 fields.
 				' Field 2n is question n+1 raw and field 2n+1 is question n+1 converted.
-				If tSplitInfo.Length = 72 Then
+				If tSplitAnswer.Length = 72 Then
 					tK = 0
-					For tJ = tSplitInfo.GetLowerBound(0) To tSplitInfo.GetUpperBound(0) Step 2
+					For tJ = tSplitAnswer.GetLowerBound(0) To tSplitAnswer.GetUpperBound(0) Step 2
 						' Groups close only when a later question crosses their upper bound. Row 5
 						' is averaged when question 34 arrives, so the last bound in tAskNumberA
 						' must stay below 36 or that group is never averaged.
@@ -55,8 +55,8 @@ Partial Public Class clsFactorScore
 							tK = tK + 1
 						End If
 						If tK < 6 Then
-							vFactorA(tK, 0) = vFactorA(tK, 0) + (CInt(tSplitInfo(tJ)) - 1)
-							vFactorA(tK, 2) = vFactorA(tK, 2) + (CInt(tSplitInfo(tJ + 1)) - 1)
+							vFactorA(tK, 0) = vFactorA(tK, 0) + (CInt(tSplitAnswer(tJ)) - 1)
+							vFactorA(tK, 2) = vFactorA(tK, 2) + (CInt(tSplitAnswer(tJ + 1)) - 1)
 						End If
 					Next
 					'//总量表值
@@ -71,10 +71,10 @@ Partial Public Class clsFactorScore
                     tAppraise2 = New String() {"无", "轻", "中", "重", "不肯定"}
                     ' Codes must be 1 to 5, or the lookup throws and the method returns False.
                     ' tAnswer(1) and tAnswer(2) must follow "@@" in vAnswer.
-                    vAppraiseA(0) = tAnswer(1) + Space(4) + tAppraise1(CInt(tSplitInfo(66)) - 1)
-                    vAppraiseA(1) = tAnswer(2) + Space(4) + tAppraise1(CInt(tSplitInfo(68)) - 1)
-                    vAppraiseA(2) = tAppraise2(CInt(tSplitInfo(70)) - 1)
-                    vAppraiseA(3) = tAppraise2(CInt(tSplitInfo(71)) - 1)
+                    vAppraiseA(0) = tAnswer(1) + Space(4) + tAppraise1(CInt(tSplitAnswer(66)) - 1)
+                    vAppraiseA(1) = tAnswer(2) + Space(4) + tAppraise1(CInt(tSplitAnswer(68)) - 1)
+                    vAppraiseA(2) = tAppraise2(CInt(tSplitAnswer(70)) - 1)
+                    vAppraiseA(3) = tAppraise2(CInt(tSplitAnswer(71)) - 1)
 					'//后处理
 					IsOk = True
 				End If
@@ -325,11 +325,11 @@ Partial Public Class clsFactorScore
 		Dim tIndex As Integer
 		Dim tQuestionNumberA() As String = New String() {"13,14,21,24,25", "4,9,15,17,19", "", "2,6,10,11,12,29", "5,22,27", "3,18,23", "7,20,26,28"}
 		' Maps answer codes 1..5 to 0, 2, 4, 6, 8. Any other code throws.
-		Dim tQNumberVA() As Integer = New Integer() {0, 2, 4, 6, 8}
+		Dim tScoreA() As Integer = New Integer() {0, 2, 4, 6, 8}
 		Dim tAnswer() As String
 		Dim tSplitQNumberA() As String
 		Dim tJ As Integer
-		Dim tArray() As Integer
+		Dim tGroupSumA() As Integer
 		Dim tNumberGroupA(,) As Integer
 		Try
 			'//创建变量计算所需确定的内容
@@ -347,22 +347,22 @@ Partial Public Class clsFactorScore
 						If tQuestionNumberA(tIndex).Length > 0 Then
 							tSplitQNumberA = Split(tQuestionNumberA(tIndex), ",")
 							For tJ = tSplitQNumberA.GetLowerBound(0) To tSplitQNumberA.GetUpperBound(0)
-								vFactorA(tIndex) = vFactorA(tIndex) + tQNumberVA(CInt(tAnswer(CInt(tSplitQNumberA(tJ)) - 1)) - 1)
+								vFactorA(tIndex) = vFactorA(tIndex) + tScoreA(CInt(tAnswer(CInt(tSplitQNumberA(tJ)) - 1)) - 1)
 							Next
 						End If
 					Next
 					' Reverses group 0. Five items at most 8 each give 0..40.
 					vFactorA(0) = 40 - vFactorA(0)
-					tArray = New Integer(1) {}
+					tGroupSumA = New Integer(1) {}
 					tNumberGroupA = New Integer(1, 1) {{8, 30}, {1, 16}}
 					For tIndex = tNumberGroupA.GetLowerBound(0) To tNumberGroupA.GetUpperBound(0)
 						For tJ = tNumberGroupA.GetLowerBound(1) To tNumberGroupA.GetUpperBound(1)
-							tArray(tIndex) = tArray(tIndex) + CInt(tAnswer(tNumberGroupA(tIndex, tJ) - 1)) - 1
+							tGroupSumA(tIndex) = tGroupSumA(tIndex) + CInt(tAnswer(tNumberGroupA(tIndex, tJ) - 1)) - 1
 						Next
 					Next
 					' Built from items 8 and 30 minus items 1 and 16, each code less one. With all
 					' four codes at 3: (8 + 4 - 4) * 2 = 16.
-					vFactorA(2) = (8 + tArray(0) - tArray(1)) * 2
+					vFactorA(2) = (8 + tGroupSumA(0) - tGroupSumA(1)) * 2
 					vFactorA(7) = vFactorA(0) + vFactorA(1) + vFactorA(2)
 					vFactorA(8) = vFactorA(3) + vFactorA(4) + vFactorA(5) + vFactorA(6)
 					' Example: f7 = 40 and f8 = 60 give 128 + 40 - 60 = 108.

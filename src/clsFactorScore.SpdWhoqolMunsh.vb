@@ -612,10 +612,10 @@ Partial Public Class clsFactorScore
          If bln_success = False Then
          Else
             '答案个数正确？
-            Dim strInfo() As String
-            strInfo = strAnswers(0).Split(g_AnswerSplitChar.ToCharArray)
+            Dim strItemAnswers() As String
+            strItemAnswers = strAnswers(0).Split(g_AnswerSplitChar.ToCharArray)
             ' The highest item read is 100, but exactly 103 fields are required.
-            bln_success = (strInfo.Length = 103)
+            bln_success = (strItemAnswers.Length = 103)
             If bln_success = False Then
             Else
                '计算分量得分
@@ -627,7 +627,7 @@ Partial Public Class clsFactorScore
 
                         Dim strArray2() As String = strArrayA(x, y).Split(",".ToCharArray)
                         For z As Integer = strArray2.GetLowerBound(0) To strArray2.GetUpperBound(0)
-                           vFactorA(y, 0) = vFactorA(y, 0) + intArray2(x, CType(strInfo(CType(strArray2(z), Integer) - 1), Integer) - 1)
+                           vFactorA(y, 0) = vFactorA(y, 0) + intArray2(x, CType(strItemAnswers(CType(strArray2(z), Integer) - 1), Integer) - 1)
                         Next
                      End If
                   Next
@@ -672,8 +672,8 @@ Partial Public Class clsFactorScore
    '日  期: 2004-8-9 11:28
    Public Function GetMunshFactorScore(ByVal vInfo As String, ByVal vAnswer As String, ByRef vFactorA() As Integer, ByRef vDoctorIdea As String) As Boolean
       Dim bln_success As Boolean '操作成功标志
-      Dim i As Integer, j As Integer
-      Dim strArray() As String
+      Dim i As Integer
+      Dim strAnswers() As String
       Dim strArray2() As String
       Dim strArray3() As String
       Dim intArray() As Integer
@@ -701,9 +701,9 @@ Partial Public Class clsFactorScore
          If bln_success = False Then
          Else
             'A.分割到数组
-            strArray = vAnswer.Split(g_AnswerSplitChar.ToCharArray)
+            strAnswers = vAnswer.Split(g_AnswerSplitChar.ToCharArray)
             '判断分割完后的数组的长度是否正确
-            bln_success = (strArray.Length = 24)
+            bln_success = (strAnswers.Length = 24)
             If bln_success = False Then
             Else
                '计算分量得分
@@ -711,14 +711,14 @@ Partial Public Class clsFactorScore
                   'B.确定所属分量
                   strArray3 = strArray2(x).Split(",".ToCharArray)
                   For y As Integer = strArray3.GetLowerBound(0) To strArray3.GetUpperBound(0)
-                     vFactorA(x) = vFactorA(x) + (CType(strArray(CType(strArray3(y), Integer) - 1), Integer) - 1)
+                     vFactorA(x) = vFactorA(x) + (CType(strAnswers(CType(strArray3(y), Integer) - 1), Integer) - 1)
                   Next
                Next
 
                ' Item 19 is in no factor list. It only adds 1 to factor 2 when its answer is below
                ' 3. Reusing bln_success here does not change the return value, because it is set
                ' True again below.
-               bln_success = (CType(strArray(18), Integer) < 3)
+               bln_success = (CType(strAnswers(18), Integer) < 3)
                If bln_success = True Then vFactorA(2) = vFactorA(2) + 1
 
                ' Factors 0 and 2 count up and factors 1 and 3 count down, offset by 24. Example: 6

@@ -13,7 +13,7 @@ Partial Public Class clsFactorScore
         Dim blnResult As Boolean
         Dim i As Integer
         Dim j As Integer
-        Dim ctlDirect As Integer()
+        Dim ctlReverseItem As Integer()
 
         Dim ctlYffsGroup(5) As String
         ctlYffsGroup(0) = "1,2,3,5,8,29,31,40,46,51,55"
@@ -61,11 +61,11 @@ Partial Public Class clsFactorScore
                     Next i
 
                     ' These items count towards factor 3 when answered 2 rather than 1.
-                    ctlDirect = {36, 42}
-                    For i = ctlDirect.GetLowerBound(0) To ctlDirect.GetUpperBound(0)
-                        vFactorA(3, 0) += CInt(ss(ctlDirect(i) * 2 - 2)) - 1
-                        If CInt(ss(ctlDirect(i) * 2 - 2)) = 2 Then
-                            vFactorA(3, 1) += intOddDirect(CInt(ss(ctlDirect(i) * 2 - 1)) - 1)
+                    ctlReverseItem = {36, 42}
+                    For i = ctlReverseItem.GetLowerBound(0) To ctlReverseItem.GetUpperBound(0)
+                        vFactorA(3, 0) += CInt(ss(ctlReverseItem(i) * 2 - 2)) - 1
+                        If CInt(ss(ctlReverseItem(i) * 2 - 2)) = 2 Then
+                            vFactorA(3, 1) += intOddDirect(CInt(ss(ctlReverseItem(i) * 2 - 1)) - 1)
                         End If
                     Next i
 
@@ -113,8 +113,8 @@ Partial Public Class clsFactorScore
         Dim i As Integer
         Dim j As Integer
 
-        Const conFactorCount As Integer = 11
-        Dim ctlLesGroup(conFactorCount) As String
+        Const conLastFactor As Integer = 11
+        Dim ctlLesGroup(conLastFactor) As String
         ctlLesGroup(0) = "1,2,3,4,5,6,8,9,10,11,12,13,15,16,18,21,22,24,26,29,33,34,35,36,37,38,39,40,41,42,43,44,45,48,49,50,51,53,54,55,56,59,61,62,63,64"
         ctlLesGroup(1) = "7,14,19,20,23,25,27,28,30,31,32,47,57"
         ctlLesGroup(2) = "17,46,52,58,60,65"
@@ -144,7 +144,7 @@ Partial Public Class clsFactorScore
 
         ' One row per item lists three 1-based factor numbers. Every row includes 4, so factor 3
         ' receives every endorsed item's weight.
-        Dim intItemOrder_1 As Integer(,) = New Integer(64, 2) { _
+        Dim intItemFactor As Integer(,) = New Integer(64, 2) { _
            {1, 4, 7}, {1, 4, 7}, {1, 4, 7}, {1, 4, 6}, {1, 4, 8}, {1, 4, 6}, _
            {2, 4, 8}, {1, 4, 9}, {1, 4, 12}, {1, 4, 7}, {1, 4, 7}, {1, 4, 12}, _
            {1, 4, 8}, {2, 4, 6}, {1, 4, 12}, {1, 4, 6}, {3, 4, 6}, {1, 4, 9}, _
@@ -162,7 +162,7 @@ Partial Public Class clsFactorScore
 
         Try
 
-            ReDim vFactorA(conFactorCount, 1)
+            ReDim vFactorA(conLastFactor, 1)
             For i = vFactorA.GetLowerBound(0) To vFactorA.GetUpperBound(0)
                 For j = vFactorA.GetLowerBound(1) To vFactorA.GetUpperBound(1)
                     vFactorA(i, j) = 0
@@ -173,7 +173,7 @@ Partial Public Class clsFactorScore
                 ss = Split(vAnswer, g_AnswerSplitChar)
                 If UBound(ss) = 64 Then
 
-                    For i = 0 To conFactorCount
+                    For i = 0 To conLastFactor
                         ' Factor 3 has no group. Splitting an empty string would give one empty
                         ' element that CInt cannot convert.
                         If ctlLesGroup(i).Length > 0 Then
@@ -204,11 +204,11 @@ Partial Public Class clsFactorScore
                             End If
                         End With
 
-                        For j = 0 To UBound(intItemOrder_1, 2)
+                        For j = 0 To UBound(intItemFactor, 2)
                             ' For example, if item 1 is answered 1 at age 35, 112 is added to
                             ' factors 0, 3 and 6.
                             If CInt(ss(i)) = 1 Then
-                                vFactorA(intItemOrder_1(i, j) - 1, 1) += intItemNorm(i)
+                                vFactorA(intItemFactor(i, j) - 1, 1) += intItemNorm(i)
                             End If
                         Next j
                     Next i
