@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
-' The jobs of table codes 2, 3, 4 and 11 to 30, and the rules they rest on.
-Public Class Jobs2To30Tests
+' Table codes 2, 3, 4 and 11 to 30 through clsFactorSave, and the rules they rest on.
+Public Class TableCodes2To30Tests
     Private Const Info As String = "23|男|大专"
 
     Private Shared Function Items(ByVal unit As String, ByVal times As Integer) As String
@@ -48,7 +48,7 @@ Public Class Jobs2To30Tests
     <InlineData(28, "1|2|3|4", 3, "", " INSERT INTO  [subFne] (Total_o,Total_a,Total_d)  VALUES (32,'正常范围','28.1.1')")>
     <InlineData(29, "1|3", 105, "", " INSERT INTO  [subAsk] (Zbg_o,Zbg_d,Yyx_o,Yyx_d,Jl_o,Jl_d,Qbzt_o,Qbzt_d,Zzx_o,Zzx_d,Yxb_o,Yxb_d,Fzg_o,Fzg_d)  VALUES (17,'29.1.3',18,'29.2.3',16,'29.3.3',15,'29.4.3',16,'29.5.3',16,'29.6.4',16,'29.7.4')")>
     <InlineData(30, "1|2", 14, "", " INSERT INTO  [subSad] (Total_o,Total_d)  VALUES (10,'30.1.1')")>
-    Public Sub JobStatement(ByVal code As Integer, ByVal unit As String, ByVal times As Integer, ByVal tail As String, ByVal expected As String)
+    Public Sub ScoresToStatement(ByVal code As Integer, ByVal unit As String, ByVal times As Integer, ByVal tail As String, ByVal expected As String)
         AssertInsert(expected, New clsFactorSave().GetTableContentSQLvalue(code, Info, Items(unit, times) & tail))
     End Sub
 
@@ -140,7 +140,7 @@ Public Class Jobs2To30Tests
     End Sub
 
     ' Sex 男 versus any other value picks the norm table, and for 16PF the age picks the band (to 18,
-    ' to 23, above); compared are the standard scores, column 1. The job statements cover 男 aged 23.
+    ' to 23, above); compared are the standard scores, column 1. The statements above cover 男 aged 23.
     <Theory>
     <InlineData("16Pf", "18|男|大专", "2", 187, "6,4,4,6,6,4,7,5,4,6,7,6,4,4,4,6")>
     <InlineData("16Pf", "24|男|大专", "2", 187, "6,5,4,7,7,3,7,5,5,6,7,7,4,4,4,7")>

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
-' The jobs of table codes 31 to 59 through clsFactorSave, and the rules they rest on.
-Public Class Jobs31To59Tests
+' Table codes 31 to 59 through clsFactorSave, and the rules they rest on.
+Public Class TableCodes31To59Tests
     Private Const Adult As String = "25|男|大学"
 
     ' n copies of v joined by "|".
@@ -46,7 +46,7 @@ Public Class Jobs31To59Tests
     End Sub
 
     ' 72 codes 2, but questions 34 and 35 raw 3 and 4: every group mean is 1, and Total holds the
-    ' 33 grouped questions only (issue 9, slip 2). The texts after "@@" lead the appraisals of
+    ' 33 grouped questions only. The texts after "@@" lead the appraisals of
     ' questions 34 and 35; with one missing, the scorer stops there and the rest stay empty.
     <Theory>
     <InlineData("@@T1@@T2", "'T1    轻度','T2    中度','轻','轻'")>
@@ -72,7 +72,7 @@ Public Class Jobs31To59Tests
     End Sub
 
     ' Half points are added up first and rounded once, half to even: 32.5 gives 32, 20.5 gives
-    ' 20, and 2.5 * 3 = 7.5 gives 8 (issue 9, slip 4). Education picks the cut-off and text.
+    ' 20, and 2.5 * 3 = 7.5 gives 8. Education picks the cut-off and text.
     <Theory>
     <InlineData("大学", "1|1|1|1|1|1|1|1|1|1|1|1|1", "32,'正常'")>
     <InlineData("文盲", "2|1|2|1|2|2|1|2|2|2|2|2|5", "8,'痴呆'")>
@@ -95,7 +95,7 @@ Public Class Jobs31To59Tests
     End Sub
 
     ' Age picks the norm row: the same sheet (item 4 = 2, the rest 1) gives a boy of 4 and one of
-    ' 16 different codes (issue 9, slip 1); a girl of 4 takes the female under-6 row.
+    ' 16 different codes; a girl of 4 takes the female under-6 row.
     <Theory>
     <InlineData("8|男|小学", "2", "1,'56.1.1',1,'',1,'56.3.1',1,'',1,'',1,''")>
     <InlineData("4|男|小学", "1", "0,'56.1.2',0,'56.2.2',0,'',0.25,'56.4.2',0,'',0.1,'56.6.2'")>
